@@ -614,7 +614,7 @@ Partial Public Class importExcel
         ' 32位的error检测 如果上面的没找到密钥就可能是32位系统或者没装office ，然后下面用jet连接excel会报错
         ' 需要检查系统类型 如果是64位，jet连接excel必定error，就直接默认禁掉jet避免萌人瞎搞 2.0.0.5.1.20
         ' 自动选择 而不是弹出msgbox 只会自动选择连接驱动，连接组件需要自己安装对应64位的
-        If Environment.GetEnvironmentVariable("PROCESSOR_ARCHITECTURE").IndexOf("64") = -1 Then
+        If (Environment.GetEnvironmentVariable("PROCESSOR_ARCHITECTURE") & "").IndexOf("64") = -1 Then
             '32位系统 =-1
         Else
             '64位系统 >-1
