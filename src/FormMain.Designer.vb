@@ -156,17 +156,17 @@ Partial Class FormMain
         '
         'LabelTask
         '
+        Me.LabelTask.AutoSize = True
         Me.LabelTask.Location = New System.Drawing.Point(12, 34)
         Me.LabelTask.Name = "LabelTask"
-        Me.LabelTask.Size = New System.Drawing.Size(760, 14)
         Me.LabelTask.TabIndex = 1
         Me.LabelTask.Text = "任务文件: 无"
         '
         'LabelUser
         '
+        Me.LabelUser.AutoSize = True
         Me.LabelUser.Location = New System.Drawing.Point(12, 54)
         Me.LabelUser.Name = "LabelUser"
-        Me.LabelUser.Size = New System.Drawing.Size(760, 14)
         Me.LabelUser.TabIndex = 2
         Me.LabelUser.Text = "账户: 未登录"
         '
