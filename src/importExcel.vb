@@ -157,12 +157,12 @@ Partial Public Class importExcel
         End If
         If Not t_bc Then Exit Sub
 
-        ' For C:\data\book.xlsx the match below begins at the final backslash, giving \book.xlsx,
+        ' For C:\data\book.xlsx the match below begins at the final backslash (or slash), giving \book.xlsx,
         ' and the replace turns it into \book.txt. Sources sharing a file name share one temp
         ' file.
         Dim t_temp As String
         ' 匹配源文件名
-        t_temp = Regex.Match(Me.TextBoxFiles.Text, "(.[^\\]*)$").Groups(1).Value
+        t_temp = Regex.Match(Me.TextBoxFiles.Text, "(.[^\\/]*)$").Groups(1).Value
         ' 替换文件后缀为.txt，默认
         t_temp = Regex.Replace(t_temp, "\.(.[^\.]*)$", ".txt", RegexOptions.IgnoreCase)
         ' 创建临时文件

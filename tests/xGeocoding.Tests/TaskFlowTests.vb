@@ -27,17 +27,17 @@ Public Class TaskFlowTests
         Dim fc As FormCreates = OpenForm(Of FormCreates)()
         fc.TextBoxF.Text = t_dir
         fc.TextBoxN.Text = "shops"
-        fc.ButtonNext.PerformClick()
+        ClickAndWait(fc, fc.ButtonNext)
         Dim ti As importTask = OpenForm(Of importTask)()
-        Assert.True(WaitFor(Function() Field(ti, "x_t") IsNot Nothing AndAlso Not CBool(Field(ti, "b_i"))))
+        WaitWorker(ti)
         Return ti
     End Function
 
     Private Function ImportToSettings(ByVal t_csv As String, ByVal t_dir As String) As FormConfig
         Dim ti As importTask = ImportUpToColumns(t_csv, t_dir)
-        ti.ButtonNext.PerformClick()
+        ClickAndWait(ti, ti.ButtonNext)
         Dim fg As FormConfig = OpenForm(Of FormConfig)()
-        Assert.True(WaitFor(Function() Field(fg, "x_t") IsNot Nothing AndAlso Not CBool(Field(fg, "b_i"))))
+        WaitWorker(fg)
         Return fg
     End Function
 
@@ -55,8 +55,7 @@ Public Class TaskFlowTests
         fg.ComboBoxMap.SelectedIndex = 1
         fg.CheckBox0.Checked = True
         fg.CheckBox4.Checked = True
-        fg.ButtonSave.PerformClick()
-        WaitWorker(fg)
+        ClickAndWait(fg, fg.ButtonSave)
         Assert.Equal("保存OK", fg.TextBoxMsg.Text)
 
         theMyPros.myTasks = New theMyPros.taskPros With {.files = t_db}
@@ -138,9 +137,9 @@ Public Class TaskFlowTests
         fc.Show()
         fc.TextBoxF.Text = t_dir
         fc.TextBoxN.Text = "blank"
-        fc.ButtonNext.PerformClick()
+        ClickAndWait(fc, fc.ButtonNext)
         Dim fg As FormConfig = OpenForm(Of FormConfig)()
-        Assert.True(WaitFor(Function() Field(fg, "x_t") IsNot Nothing AndAlso Not CBool(Field(fg, "b_i"))))
+        WaitWorker(fg)
         Assert.Equal(Path.Combine(t_dir, "blank_geo.db"), Path.GetFullPath(theMyPros.myTasks.files.Replace("\", "/")))
         Assert.StartsWith("空白任务", fg.TextBoxMsg.Text)
         Assert.Equal(11, Rows(theMyPros.myTasks.files, "select * from [cfg]").Count)
@@ -160,7 +159,7 @@ Public Class TaskFlowTests
         Assert.Equal(1, theMyPros.readTasksConfig())
         Dim fe As New exportDatas
         fe.Show()
-        Assert.True(WaitFor(Function() Field(fe, "x_t") IsNot Nothing AndAlso Not CBool(Field(fe, "b_i"))))
+        WaitWorker(fe)
         fe.TextBoxPaths.Text = t_dir
         fe.TextBoxN.Text = "out"
         Return fe
@@ -168,8 +167,7 @@ Public Class TaskFlowTests
 
     Private Sub ExportAs(ByVal fe As exportDatas, ByVal rb As RadioButton)
         rb.Checked = True
-        fe.ButtonToFiles.PerformClick()
-        WaitWorker(fe)
+        ClickAndWait(fe, fe.ButtonToFiles)
     End Sub
 
     <Fact>
@@ -194,7 +192,8 @@ Public Class TaskFlowTests
         Assert.DoesNotContain("<name>星光咖啡2号店</name>", t_kml)
 
         ' An existing file is not overwritten; SQLite has its own message.
-        ExportAs(fe, fe.RadioButton1)
+        fe.RadioButton1.Checked = True
+        fe.ButtonToFiles.PerformClick()
         Assert.StartsWith("【生成失败】", fe.TextBoxMsg.Text)
         ExportAs(fe, fe.RadioButton6)
         Assert.Equal("暂时不支持此方式", fe.TextBoxMsg.Text)

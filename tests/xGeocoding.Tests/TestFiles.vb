@@ -26,6 +26,7 @@ Public Module TestFiles
         If b_started Then Return
         Control.CheckForIllegalCrossThreadCalls = False
         Directory.CreateDirectory(Path.Combine(Application.StartupPath, "xdb"))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "xdb", "accdb"), Path.Combine(Application.StartupPath, "xdb", "accdb"), True)
         Using f As New FormStart
             Dim h As IntPtr = f.Handle
             f.ThreadProcTask()
@@ -62,14 +63,26 @@ Public Module TestFiles
     End Function
 
     ''' <summary>
-    ''' Waits until the form's worker thread (its field x_t) has ended.
+    ''' Pumps until the form has started a worker thread (its field x_t) other than t_old, then
+    ''' waits for it without pumping, so no paint runs while it writes to the controls.
     ''' </summary>
-    Public Sub WaitWorker(ByVal f As Object)
+    Public Sub WaitWorker(ByVal f As Object, Optional ByVal t_old As Thread = Nothing)
+        Dim t As Thread = Nothing
         Assert.True(WaitFor(Function()
-                                Dim t As Thread = CType(Field(f, "x_t"), Thread)
-                                Return t Is Nothing OrElse Not t.IsAlive
-                            End Function), "worker thread still running")
+                                t = CType(Field(f, "x_t"), Thread)
+                                Return t IsNot Nothing AndAlso t IsNot t_old
+                            End Function), "no worker thread started")
+        Assert.True(t.Join(60000), "worker thread still running")
         Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Clicks the button and waits for the worker thread it starts.
+    ''' </summary>
+    Public Sub ClickAndWait(ByVal f As Object, ByVal b As Button)
+        Dim t_old As Thread = CType(Field(f, "x_t"), Thread)
+        b.PerformClick()
+        WaitWorker(f, t_old)
     End Sub
 
     Public Function Field(ByVal f As Object, ByVal t_name As String) As Object
