@@ -164,8 +164,9 @@ Public Class FormMain
                                 Case 3 : a_r = convertXYQQ(i_s, t_pts)
                                 Case Else : a_r = convertOffsetMapBar(i_s, t_pts)
                             End Select
-                            a_lngs = a_r(1).Split(","c)
-                            a_lats = a_r(2).Split(","c)
+                            ' convertXYGPSspg leaves a trailing comma on both lists.
+                            a_lngs = a_r(1).Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
+                            a_lats = a_r(2).Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
                             If a_r(0) = "200" AndAlso a_lngs.Length = i_b AndAlso a_lats.Length = i_b Then
                                 For j As Integer = 0 To i_b - 1
                                     d_lat(a_b(j), k) = CDec(a_lats(j))

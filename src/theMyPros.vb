@@ -314,8 +314,8 @@ Public Class theMyPros
                     Dim a_Coor() As String
                     For i As Integer = 0 To UBound(a_y)
                         a_Coor = a_y(i).Split(",")
-                        a_lngs &= a_Coor(1) & ","
-                        a_lats &= a_Coor(0) & ","
+                        a_lngs &= a_Coor(0) & ","
+                        a_lats &= a_Coor(1) & ","
                     Next
                 End If
             End If
