@@ -1152,12 +1152,12 @@ Public Class FormTest
 
         If t_txt <> "" Then
             If Me.RadioButton1.Checked = True Then
-                t_txt = Regex.Replace(t_txt, "(\r\n)+", ",", RegexOptions.IgnoreCase)
+                t_txt = Regex.Replace(t_txt, "(\r?\n)+", ",", RegexOptions.IgnoreCase)
             Else
                 ' Example: a, line break, b, line break becomes a","b"," here. The next line
                 ' strips the trailing "," and the outer quotes then give "a","b". Runs of line
                 ' breaks collapse, so blank lines add no empty items.
-                t_txt = Regex.Replace(t_txt, "(\r\n)+", """,""", RegexOptions.IgnoreCase)
+                t_txt = Regex.Replace(t_txt, "(\r?\n)+", """,""", RegexOptions.IgnoreCase)
 
                 t_txt = Regex.Replace(t_txt, """\,""$", "", RegexOptions.IgnoreCase)
                 t_txt = """" & t_txt & """"
