@@ -138,10 +138,10 @@ Public Class FormTestTests
         Assert.StartsWith("数据连接失败：", ft.TextBoxMsg.Text)
 
         Directory.CreateDirectory(Path.Combine(t_dir, "F:", "VS"))
-        File.WriteAllText(Path.Combine(t_dir, "F:", "VS", "xConfig.ini"), "[sqlLocal]Data Source=localhost,1;Initial Catalog=geo;User ID=sa;Password=x;Connect Timeout=2[/sqlLocal]")
+        File.WriteAllText(Path.Combine(t_dir, "F:", "VS", "xConfig.ini"), "[sqlLocal]Data Source=np:\\.\pipe\none\sql\query;Initial Catalog=geo;User ID=sa;Password=x[/sqlLocal]")
         Process.Start(New ProcessStartInfo("ln", "-s ""F:/VS/xConfig.ini"" ""F:\VS\xConfig.ini""") With {.WorkingDirectory = t_dir, .UseShellExecute = False}).WaitForExit()
         FormTest.initMyAppConfig()
-        Assert.StartsWith("Data Source=localhost,1;", FormTest.theCFG.sqlLocal)
+        Assert.StartsWith("Data Source=np:", FormTest.theCFG.sqlLocal)
         ft.expRegions()
         Assert.StartsWith("数据连接失败：", ft.TextBoxMsg.Text)
         Assert.False(File.Exists(Path.Combine(t_dir, "E:", "Pub", "region_156.txt")))
