@@ -58,7 +58,6 @@ Public Module TestFiles
             Application.DoEvents()
             Thread.Sleep(20)
         End While
-        Application.DoEvents()
         Return cond()
     End Function
 
