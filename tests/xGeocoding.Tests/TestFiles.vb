@@ -38,12 +38,12 @@ Public Module TestFiles
     ''' Shops around Beijing: id, name, address, city, tel, lat, lng; the columns kept are chosen
     ''' by index, a header row first.
     ''' </summary>
-    Public Function WriteShops(ByVal t_dir As String, ByVal t_name As String, ByVal a_cols() As Integer, Optional ByVal n As Integer = 20) As String
+    Public Function WriteShops(ByVal t_dir As String, ByVal t_name As String, ByVal a_cols() As Integer) As String
         Dim a_head() As String = {"id", "name", "address", "city", "tel", "lat", "lng"}
         Dim t_file As String = Path.Combine(t_dir, t_name)
         Dim sw As New StreamWriter(t_file, False, New System.Text.UTF8Encoding(False))
         sw.WriteLine(String.Join(",", a_cols.Select(Function(c) a_head(c))))
-        For i As Integer = 0 To n - 1
+        For i As Integer = 0 To 19
             Dim a_v() As String = {CStr(1001 + i), "星光咖啡" & i & "号店", "北京市朝阳区建国路" & (10 + i) & "号", "北京市", "010-6100" & (1000 + i),
                                    (39.9 + i * 0.001).ToString("0.000000"), (116.4 + i * 0.001).ToString("0.000000")}
             sw.WriteLine(String.Join(",", a_cols.Select(Function(c) a_v(c))))
