@@ -79,8 +79,9 @@ Public Class FormMain
     End Sub
 
     ''' <summary>
-    ''' Converts the waiting rows (B_GEO = 1) with source coordinates into every chosen output
-    ''' system, then tags each row still marked B_RID = 1 with its nearest region.
+    ''' Converts the rows with source coordinates that wait (B_GEO = 1) or still lack a chosen
+    ''' output (that pair 0,0) into every chosen output system, then tags each row still marked
+    ''' B_RID = 1 with its nearest region.
     ''' </summary>
     Public Sub taskGeocoding()
         Dim t_s As DateTime = Now
@@ -114,10 +115,15 @@ Public Class FormMain
             i_addr = Convert.ToInt32(cms.ExecuteScalar)
 
             '坐标转换
-            cms.CommandText = "select count(*) from [tasks] where [B_GEO] = 1 and [XID] >= 0 and [XID] <= 4"
+            Dim t_where As String = "[XID] >= 0 and [XID] <= 4 and ([B_GEO] = 1"
+            For k As Integer = 0 To 4
+                If myTasks.ExportLatLng(k) = k Then t_where &= " or ([" & n_lat(k) & "] = 0 and [" & n_lng(k) & "] = 0)"
+            Next
+            t_where &= ")"
+            cms.CommandText = "select count(*) from [tasks] where " & t_where
             i_n = Convert.ToInt32(cms.ExecuteScalar)
             ReDim a_id(i_n), a_xid(i_n), d_lat(i_n, 4), d_lng(i_n, 4), b_ok(i_n, 4)
-            cms.CommandText = "select * from [tasks] where [B_GEO] = 1 and [XID] >= 0 and [XID] <= 4 order by [ID]"
+            cms.CommandText = "select * from [tasks] where " & t_where & " order by [ID]"
             dr = cms.ExecuteReader
             i_n = 0
             While dr.Read

@@ -32,7 +32,8 @@ Public Class GeocodingRunTests
     End Sub
 
     ''' <summary>
-    ''' A blank task file with the given output systems and rows (XID, LAT, LNG, Address).
+    ''' A blank task file with the given output systems and rows (XID, LAT, LNG, Address[, B_GEO]);
+    ''' B_GEO is 1 unless given.
     ''' </summary>
     Private Function MakeTask(ByVal t_outputs As String, ByVal a_rows As Object()()) As String
         theMyPros.myTasksTemp = New theMyPros.taskPros With {.files = Path.Combine(t_dir, "run_geo.db")}
@@ -46,12 +47,13 @@ Public Class GeocodingRunTests
                 cmd.ExecuteNonQuery()
                 For Each r As Object() In a_rows
                     Dim i_s As Integer = Math.Max(CInt(r(0)), 0)
-                    cmd.CommandText = "insert into [tasks] ([XID],[" & theMyPros.n_lat(i_s) & "],[" & theMyPros.n_lng(i_s) & "],[Address],[B_GEO],[B_RID]) values (@x,@lat,@lng,@a,1,@rid)"
+                    cmd.CommandText = "insert into [tasks] ([XID],[" & theMyPros.n_lat(i_s) & "],[" & theMyPros.n_lng(i_s) & "],[Address],[B_GEO],[B_RID]) values (@x,@lat,@lng,@a,@geo,@rid)"
                     cmd.Parameters.Clear()
                     cmd.Parameters.AddWithValue("@x", r(0))
                     cmd.Parameters.AddWithValue("@lat", r(1))
                     cmd.Parameters.AddWithValue("@lng", r(2))
                     cmd.Parameters.AddWithValue("@a", r(3))
+                    cmd.Parameters.AddWithValue("@geo", If(r.Length > 4, r(4), 1))
                     cmd.Parameters.AddWithValue("@rid", If(CInt(r(0)) < 0, 0, 1))
                     cmd.ExecuteNonQuery()
                 Next
@@ -87,14 +89,16 @@ Public Class GeocodingRunTests
 
     <Fact>
     Public Sub RunConvertsTheWaitingRowsAndTagsRegions()
-        Dim t_db As String = MakeTask("0,1,4", {New Object() {0, 39.9, 116.4, "0"}, New Object() {0, 39.92, 116.45, "0"}})
+        ' The third row as importTask writes it for GeoType 3 (coordinates and address): B_GEO 0.
+        Dim t_db As String = MakeTask("0,1,4", {New Object() {0, 39.9, 116.4, "0"}, New Object() {0, 39.92, 116.45, "0"}, New Object() {0, 39.93, 116.42, "北京市东城区", 0}})
         MakeRegions()
         Dim fm As FormMain = Run()
 
-        Assert.StartsWith("坐标转换 = 2 行完成, 0 行仍待转换" & vbNewLine & "地区标记 = 2 行", fm.TextBoxMsg.Text)
+        Assert.StartsWith("坐标转换 = 3 行完成, 0 行仍待转换" & vbNewLine & "地区标记 = 3 行", fm.TextBoxMsg.Text)
         Dim l As List(Of Object()) = Rows(t_db, "select [LAT],[LNG],[LATG],[LNGG],[LATM],[LNGM],[B_GEO],[RID],[RIDS],[Region],[B_RID] from [tasks] order by [ID]")
         Assert.Equal(New Object() {39.9D, 116.4D, 39.90140353D, 116.40624278D, 39.90085D, 116.39545D, 0L, 110101000000L, 110101L, "北京市 东城区", 0L}, l(0))
         Assert.Equal(New Object() {39.92D, 116.45D, 39.921355D, 116.45617901D, 39.92081D, 116.44513D, 0L, 110105000000L, 110105L, "北京市 朝阳区", 0L}, l(1))
+        Assert.Equal(New Object() {39.93D, 116.42D, 39.93139817D, 116.42623662D, 39.93074D, 116.41521D, 0L, 110101000000L, 110101L, "北京市 东城区", 0L}, l(2))
         Assert.True(fm.MenuStrip1.Enabled)
     End Sub
 
