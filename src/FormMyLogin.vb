@@ -85,7 +85,7 @@ Public Class FormMyLogin
             If t_msg_res.IndexOf("[oid=") <> -1 Then
                 ' [oid][enable][status][expire]
                 theMyPros.myUserInfo.uid = CType(Regex.Match(t_msg_res, "\[uid\=([0-9]{1,10})\]").Groups(1).Value, Integer)
-                theMyPros.myUserInfo.oid = CType(Regex.Match(t_msg_res, "\[oid\=([0-9]{1,10})\]").Groups(1).Value, Integer)
+                theMyPros.myUserInfo.oid = CType(Regex.Match(t_msg_res, "\[oid\=(-?[0-9]{1,10})\]").Groups(1).Value, Integer)
                 theMyPros.myUserInfo.mail = Regex.Match(t_msg_res, "\[mail\=(.[^\[\]]*)\]").Groups(1).Value
                 theMyPros.myUserInfo.pass = Regex.Match(t_msg_res, "\[pass\=(.[^\[\]]*)\]").Groups(1).Value
                 theMyPros.myUserInfo.key = Regex.Match(t_msg_res, "\[keys\=(.[^\[\]]*)\]").Groups(1).Value

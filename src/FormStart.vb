@@ -140,7 +140,7 @@ Public Class FormStart
                                 If myPage <> "" Then
                                     If isTest("\[status\=200\]", myPage, False) Then
                                         theMyPros.myUserInfo.uid = Regex.Match(myPage, "\[uid\=([0-9]{1,10})\]").Groups(1).Value
-                                        theMyPros.myUserInfo.oid = Regex.Match(myPage, "\[oid\=([0-9]{1,10})\]").Groups(1).Value
+                                        theMyPros.myUserInfo.oid = Regex.Match(myPage, "\[oid\=(-?[0-9]{1,10})\]").Groups(1).Value
                                         theMyPros.myUserInfo.mail = Regex.Match(myPage, "\[mail\=(.[^\[\]]*)\]").Groups(1).Value
                                         theMyPros.myUserInfo.pass = Regex.Match(myPage, "\[pass\=(.[^\[\]]*)\]").Groups(1).Value
                                         theMyPros.myUserInfo.key = Regex.Match(myPage, "\[keys\=(.[^\[\]]*)\]").Groups(1).Value

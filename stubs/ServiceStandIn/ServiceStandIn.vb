@@ -8,7 +8,9 @@
 '   listed by updates/1/2/newfiles.txt and served from updates/1/2/files/. It serves no updater.
 ' - accounts.txt: mail,MD5 of the password (as FormMyLogin sends it),uid,oid,money,keys. It is a
 '   sign-in service only: every expiry it answers lies in the past, so no account has a live
-'   subscription.
+'   subscription, and __app/convert/ answers as for an unpaid account (701 for a key of no account
+'   or of one never subscribed, oid < 0; 702 for an expired one), with no result. Only a test's own
+'   call sets Paid, which makes it answer as for a paid account.
 ' - keys.txt: the map keys the three map APIs accept; any other key gets each API's own error.
 ' Conversions use the published formulas (WGS84 to GCJ-02, GCJ-02 to BD-09 and back) and
 ' theMyPros.getMapBarToGPS for Mapbar.
@@ -24,6 +26,11 @@ Imports xGeocoding
 Public Module ServiceStandIn
 
     Private t_data As String
+
+    ''' <summary>
+    ''' Set by a test's own call only: __app/convert/ answers an account's key as a paid one.
+    ''' </summary>
+    Public Paid As Boolean = False
 
     Public Sub Main(ByVal args() As String)
         Dim ls As TcpListener = Start(If(args.Length > 0, CInt(args(0)), 8089), If(args.Length > 1, args(1), Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data")))
@@ -108,7 +115,11 @@ Public Module ServiceStandIn
         ElseIf t_path = "app.geoservice.example/__app/v2/login.ashx" Then
             Return Text(XCommons.myEncrypts(Login(XCommons.myDecrypts(Web.HttpUtility.ParseQueryString(t_body)("get"), theMyPros.AES_KEY_WEB, theMyPros.AES_IV_WEB)), theMyPros.AES_KEY_WEB, theMyPros.AES_IV_WEB))
         ElseIf t_path = "app.geoservice.example/__app/convert/" Then
-            ' point: lng,lat;... in system "from"; result: lng,lat|... in system "to".
+            ' key: uid X keys of an account; point: lng,lat;... in system "from"; result: lng,lat|...
+            ' in system "to".
+            Dim a_act() As String = File.ReadAllLines(Path.Combine(t_data, "accounts.txt")).Select(Function(l) l.Split(","c)).FirstOrDefault(
+                Function(a) Not a(0).StartsWith("#") AndAlso a.Length >= 6 AndAlso a(2) & "X" & a(5) = q("key"))
+            If a_act Is Nothing OrElse Not Paid Then Return Text("<status>" & If(a_act Is Nothing OrElse CInt(a_act(3)) < 0, 701, 702) & "</status>")
             Dim a_r As New List(Of String)
             For Each p As Double() In Points(q("point"), False)
                 Dim r As Double() = Convert(CInt(q("from")), CInt(q("to")), p(0), p(1))

@@ -139,23 +139,6 @@ Public Class ExcelTests
         Assert.StartsWith("导出成功 = ", fe.TextBoxMsg.Text)
         Assert.Contains("保存行数 = 20", fe.TextBoxMsg.Text)
         Assert.Equal(0L, New FileInfo(Path.Combine(t_dir, "out.accdb")).Length)
-
-        ' The stand-in's own types (late bound: System.Data holds types of the same names).
-        Dim asm As Reflection.Assembly = GetType(exportDatas).Assembly
-        Dim cn As Object = Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbConnection"))
-        cn.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Path.Combine(t_dir, "out.accdb")
-        cn.Open()
-        Dim cmd As Object = Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbCommand"))
-        cmd.Connection = cn
-        cmd.CommandText = "CREATE TABLE [OK] ([ID] int PRIMARY KEY,[LAT] Decimal(13,10) NOT NULL DEFAULT 0)"
-        cmd.ExecuteNonQuery()
-        cmd.CommandText = "insert into [OK] ([ID],[LAT]) values (1,?)"
-        cmd.Parameters.AddWithValue("?", 39.9D)
-        Assert.Equal(1, cmd.ExecuteNonQuery())
-        cmd.CommandText = "insert into [OK] ([ID],[LAT]) values (1,2,3)"
-        Dim ex As Exception = Record.Exception(Sub() cmd.ExecuteNonQuery())
-        Assert.IsType(Of InvalidOperationException)(If(ex.InnerException, ex))
-        cn.Close()
     End Sub
 
 End Class

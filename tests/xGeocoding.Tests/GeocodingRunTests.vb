@@ -28,6 +28,7 @@ Public Class GeocodingRunTests
     Public Sub Dispose() Implements IDisposable.Dispose
         CloseAll()
         ls.Stop()
+        ServiceStandIn.ServiceStandIn.Paid = False
         WebRequest.DefaultWebProxy = p_old
     End Sub
 
@@ -92,6 +93,8 @@ Public Class GeocodingRunTests
         ' The third row as importTask writes it for GeoType 3 (coordinates and address): B_GEO 0.
         Dim t_db As String = MakeTask("0,1,4", {New Object() {0, 39.9, 116.4, "0"}, New Object() {0, 39.92, 116.45, "0"}, New Object() {0, 39.93, 116.42, "北京市东城区", 0}})
         MakeRegions()
+        theMyPros.myUserInfo = New theMyPros.myUser With {.uid = 1001, .key = "K1001DEMO"}
+        ServiceStandIn.ServiceStandIn.Paid = True
         Dim fm As FormMain = Run()
 
         Assert.StartsWith("坐标转换 = 3 行完成, 0 行仍待转换" & vbNewLine & "地区标记 = 3 行", fm.TextBoxMsg.Text)
@@ -103,8 +106,9 @@ Public Class GeocodingRunTests
     End Sub
 
     ''' <summary>
-    ''' Baidu is https and can't be reached: its rows wait. Address-only rows wait for a map search.
-    ''' Without a regions file the run says so and goes on.
+    ''' Unpaid, the conversion service converts nothing, and Baidu is https and can't be reached:
+    ''' their rows wait. Address-only rows wait for a map search. Without a regions file the run
+    ''' says so and goes on.
     ''' </summary>
     <Fact>
     Public Sub UnreachableSystemsAndAddressesWait()
@@ -112,14 +116,12 @@ Public Class GeocodingRunTests
         Dim fm As FormMain = Run()
 
         Assert.Contains("坐标转换 = 0 行完成, 1 行仍待转换", fm.TextBoxMsg.Text)
-        Assert.Contains("LATB/LNGB 转换失败 = 1 行", fm.TextBoxMsg.Text)
+        Assert.Contains("LAT/LNG 转换失败 = 1 行" & vbNewLine & "LATB/LNGB 转换失败 = 1 行", fm.TextBoxMsg.Text)
         Assert.Contains("百度、腾讯坐标转换接口 (https) 无法访问", fm.TextBoxMsg.Text)
         Assert.Contains("只有地址的 1 行需要地图搜索", fm.TextBoxMsg.Text)
         Assert.Contains("没有地区库文件，跳过地区标记。", fm.TextBoxMsg.Text)
         Dim l As List(Of Object()) = Rows(t_db, "select [LAT],[LNG],[LATB],[B_GEO] from [tasks] order by [ID]")
-        Assert.Equal(39.9, CDbl(l(0)(0)), 5)
-        Assert.Equal(116.4, CDbl(l(0)(1)), 5)
-        Assert.Equal(New Object() {0D, 1L}, {l(0)(2), l(0)(3)})
+        Assert.Equal(New Object() {0D, 0D, 0D, 1L}, l(0))
         Assert.Equal(New Object() {0D, 0D, 0D, 1L}, l(1))
     End Sub
 

@@ -77,7 +77,7 @@ Public Class ServiceTests
         Assert.StartsWith("错误代码 501 = 密码错误", login("demo@mail.example", "wrong123"))
         Assert.Equal("", fl.TextBoxPass.Text)
         Assert.StartsWith("订阅(8)过期！", login("demo@mail.example", "demo123"))
-        Assert.StartsWith("同步数据时出错", login("nosub@mail.example", "nosub456"))
+        Assert.StartsWith("未订阅此服务！", login("nosub@mail.example", "nosub456"))
         Assert.False(File.Exists(Path.Combine(Application.StartupPath, "xdb", "my.dbg")))
         Assert.False(fl.IsDisposed)
     End Sub

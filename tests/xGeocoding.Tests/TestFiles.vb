@@ -76,9 +76,10 @@ Public Module TestFiles
     End Sub
 
     ''' <summary>
-    ''' Clicks the button and waits for the worker thread it starts.
+    ''' Clicks the button, once the form has enabled it, and waits for the worker thread it starts.
     ''' </summary>
     Public Sub ClickAndWait(ByVal f As Object, ByVal b As Button)
+        Assert.True(WaitFor(Function() b.Enabled), "button not enabled")
         Dim t_old As Thread = CType(Field(f, "x_t"), Thread)
         b.PerformClick()
         WaitWorker(f, t_old)
