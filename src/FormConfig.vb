@@ -76,7 +76,7 @@ Public Class FormConfig
             End If
         Next
         If s_type <> "" Then
-            s_type = Regex.Replace(s_type, "\,#", "", RegexOptions.IgnoreCase)
+            s_type = Regex.Replace(s_type, "\,$", "", RegexOptions.IgnoreCase)
         End If
 
         TextBoxMsg.Text = "连接任务文件中..."
@@ -120,7 +120,7 @@ Public Class FormConfig
             b_locked = True
             b_save = False
         Catch ex As Exception
-            TextBoxMsg.Text = "读写数据库时失败：" & myTasksTemp.files & " 返回：" & ex.Message.ToString
+            TextBoxMsg.Text = "读写数据库时失败：" & myTasks.files & " 返回：" & ex.Message.ToString
             TextBoxMsg.ForeColor = Color.Red
         Finally
             cms.Dispose()
@@ -413,6 +413,7 @@ Public Class FormConfig
         Catch ex As Exception
             TextBoxMsg.Text = "读取配置表时出错：" & ex.Message.ToString()
         Finally
+            cms.Dispose()
             cn.Close()
             cn.Dispose()
         End Try

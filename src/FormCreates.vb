@@ -135,9 +135,12 @@ Public Class FormCreates
             b_st = False
             TextBoxMsg.Text = "读写数据库时失败：" & theMyPros.myTasksTemp.files & vbCrLf & ex.Message.ToString
         Finally
+            axCmd.Dispose()
             axConn.Close()
             axConn.Dispose()
         End Try
+        ' A half-built file would refuse a retry under the same name.
+        If Not b_st Then File.Delete(theMyPros.myTasksTemp.files)
     End Sub
 
     Public Delegate Sub InvokeDelegate()
@@ -263,7 +266,7 @@ Public Class FormCreates
             filesName = Regex.Replace(filesName, "\.(.[^\.]*)$", "", RegexOptions.IgnoreCase)
             ' This drops the last backslash and file name, so C:\data\shops.xlsx leaves the folder
             ' C:\data.
-            myStr = Regex.Replace(myStr, "(.[^\\+]*)$", "", RegexOptions.IgnoreCase)
+            myStr = Regex.Replace(myStr, "(.[^\\]*)$", "", RegexOptions.IgnoreCase)
             TextBoxF.Text = myStr
             Label4.Text = "通过几步将 " & theMyPros.myTasksTemp.SourceType & " 中的地址或纬度经度数据保存在任务文件中，便可以开始工作了。"
         Else

@@ -95,7 +95,8 @@ Public Class FormStart
                         Me.LabelMsg.Text = "检查文件版本..."
                         Application.DoEvents()
 
-                        If Not System.IO.File.Exists(myfile) Then
+                        ' Only a listed file that stays inside the program's folder is synchronised.
+                        If Not System.IO.File.Exists(myfile) AndAlso Path.GetFullPath(myfile.Replace("\", Path.DirectorySeparatorChar)).StartsWith(Path.GetFullPath(myStartPaths) & Path.DirectorySeparatorChar) Then
                             mysFiles = Directory.GetFiles(Application.StartupPath & "\" & myMatch.Groups(4).ToString, myMatch.Groups(2).ToString & "_*." & myMatch.Groups(1).ToString)
                             If mysFiles.Length > 0 Then
                                 For mysI = 0 To UBound(mysFiles)

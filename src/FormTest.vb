@@ -776,6 +776,9 @@ Public Class FormTest
 
         Application.DoEvents()
 
+        ' A failed query or write ends in its message; the reader and the file are closed.
+        Dim fileStream As System.IO.StreamWriter = Nothing
+        Try
         sql.CommandText = "select count(*) from [x_regions] where [B_E] = 1 and [T_ABC] <> '0'"
         C_TOTAL = Convert.ToInt32(sql.ExecuteScalar())
         ' When no rows qualify, no file is written, and any earlier export stays in place.
@@ -789,7 +792,7 @@ Public Class FormTest
             Application.DoEvents()
 
             ' The header line is always the first line of the export, ahead of the data rows.
-            Dim fileStream = New System.IO.StreamWriter("E:\Pub\region_156.txt", False, Encoding.UTF8)
+            fileStream = New System.IO.StreamWriter("E:\Pub\region_156.txt", False, Encoding.UTF8)
             fileStream.WriteLine("# elvovo.com #")
 
             sql.CommandText = "select [ID],[FID],[I_C],[T_TT],[T_TS],[X_LAT],[X_LNG],[G_LAT],[G_LNG],[B_LAT],[B_LNG],[Q_LAT],[Q_LNG],[B_Z] from [x_regions] where [B_E] = 1 and [T_ABC] <> '0' order by [ID] ASC"
@@ -836,6 +839,11 @@ Public Class FormTest
         Else
             TextBoxMsg.Text = "没有数据可以生成"
         End If
+        Catch ex As Exception
+            If Not reader Is Nothing Then reader.Close()
+            If Not fileStream Is Nothing Then fileStream.Dispose()
+            TextBoxMsg.Text = "导出行政区时出错：" & ex.Message.ToString
+        End Try
 
         sqlConnection.Close()
         sqlConnection.Dispose()
@@ -1016,6 +1024,7 @@ Public Class FormTest
 
         Dim bytearrayinput(fsInput.Length - 1) As Byte
         fsInput.Read(bytearrayinput, 0, bytearrayinput.Length)
+        fsInput.Close()
         cryptostream.Write(bytearrayinput, 0, bytearrayinput.Length)
         ' Closing the CryptoStream writes the final padded block and closes fsEncrypted.
         cryptostream.Close()
@@ -1053,6 +1062,8 @@ Public Class FormTest
         fsDecrypted.Write(New System.IO.StreamReader(cryptostreamDecr, System.Text.Encoding.Default).ReadToEnd())
         fsDecrypted.Flush()
         fsDecrypted.Close()
+        ' Closing the CryptoStream closes fsread as well.
+        cryptostreamDecr.Close()
     End Sub
 
     Public Sub theTests()

@@ -42,14 +42,12 @@ Public Class XCommons
     End Function
 
     ''' <summary>
-    ''' Only the digits 1 to 9 are replaced, one after another; letters and 0 pass through
+    ''' Each digit k from 1 to 9 becomes 10 - k, in one pass; letters and 0 pass through
     ''' unchanged.
     ''' </summary>
     Public Shared Function safeMD5(ByVal t_t As String) As String
 
-        For k As Integer = 1 To 9
-            t_t = t_t.Replace(CStr(k), CStr(10 - k))
-        Next
+        t_t = Regex.Replace(t_t, "[1-9]", Function(t_m As Match) CStr(10 - CInt(t_m.Value)))
 
 
         Return t_t
@@ -148,8 +146,8 @@ Public Class XCommons
                 oT = Nothing
             End If
         Catch ex As Exception
-            ' On failure the exception message comes back as if it were the file text.
-            _return = ex.Message.ToString
+            ' An unreadable file reads as empty, like a missing one.
+            _return = ""
         End Try
 
         Return _return
@@ -174,6 +172,7 @@ Public Class XCommons
         If My.Computer.Network.IsAvailable = False Then
             Return ""
         End If
+        Dim myResponse As HttpWebResponse = Nothing
         Try
             Dim aspx As HttpWebRequest = CType(WebRequest.Create(strUrl), HttpWebRequest)
             aspx.ContentType = "application/x-www-form-urlencoded"
@@ -185,13 +184,14 @@ Public Class XCommons
             End If
             aspx.KeepAlive = False
 
-            Dim myResponse As HttpWebResponse = CType(aspx.GetResponse(), HttpWebResponse)
+            myResponse = CType(aspx.GetResponse(), HttpWebResponse)
             Dim sr As System.IO.StreamReader = New System.IO.StreamReader(myResponse.GetResponseStream(), System.Text.Encoding.GetEncoding(pageCode))
             strReadAll = sr.ReadToEnd
             myResponse.Close()
             sr.Close()
             sr.Dispose()
         Catch
+            If Not myResponse Is Nothing Then myResponse.Close()
         End Try
         Return strReadAll
     End Function

@@ -282,7 +282,7 @@ Public Class exportDatas
                 s_write = "<Placemark><name>"
                 ' A Titles value of "0" counts as empty, and the placemark is then named by ID.
                 If d_t(i, 2) <> "0" Then
-                    s_write &= d_t(i, 2)
+                    s_write &= System.Security.SecurityElement.Escape(d_t(i, 2))
                 Else
                     s_write &= d_i(i, 0)
                 End If
@@ -290,15 +290,15 @@ Public Class exportDatas
                 s_write &= "</name>" &
                             "<LookAt><longitude>" & d_lng(i, 0) & "</longitude><latitude>" & d_lat(i, 0) & "</latitude><altitude>0</altitude><range>1000</range><tilt>0</tilt><heading>0</heading></LookAt>" &
                             "<Point><coordinates>" & d_lng(i, 0) & "," & d_lat(i, 0) & ",0</coordinates></Point>" &
-                            "<description>" & d_t(i, 3) '
+                            "<description>" & System.Security.SecurityElement.Escape(d_t(i, 3)) '
                 If d_t(i, 4) <> "0" Then
-                    s_write &= ", 反解=" & d_t(i, 4)
+                    s_write &= ", 反解=" & System.Security.SecurityElement.Escape(d_t(i, 4))
                 End If
                 If d_i(i, 3) <> -1 Then
                     s_write &= ", 解析地图=" & d_i(i, 3)
                 End If
                 If d_t(i, 0) <> "0" Then
-                    s_write &= ", SID = " & d_t(i, 0)
+                    s_write &= ", SID = " & System.Security.SecurityElement.Escape(d_t(i, 0))
                 End If
 
                 s_write &= "</description>" &
@@ -397,11 +397,11 @@ Public Class exportDatas
 
                 s_write = d_i(i, 0) & ","
 
-                ' Text fields are wrapped in double quotes. Numbers are written bare, in the same
-                ' column order as the header.
+                ' Text fields are wrapped in double quotes, a quote inside them doubled. Numbers are
+                ' written bare, in the same column order as the header.
                 s_write = s_write &
-                        """" & d_t(i, 0) & """,""" & d_t(i, 1) & """,""" & d_t(i, 2) & """,""" & d_t(i, 3) & """,""" & d_t(i, 4) &
-                        """,""" & d_t(i, 5) & """,""" & d_t(i, 6) & """,""" & d_t(i, 7) & """,""" & d_t(i, 8) & ""","
+                        """" & d_t(i, 0).Replace("""", """""") & """,""" & d_t(i, 1).Replace("""", """""") & """,""" & d_t(i, 2).Replace("""", """""") & """,""" & d_t(i, 3).Replace("""", """""") & """,""" & d_t(i, 4).Replace("""", """""") &
+                        """,""" & d_t(i, 5).Replace("""", """""") & """,""" & d_t(i, 6).Replace("""", """""") & """,""" & d_t(i, 7).Replace("""", """""") & """,""" & d_t(i, 8).Replace("""", """""") & ""","
 
                 s_write = s_write & d_l(i, 0) & "," & d_i(i, 1) & "," & d_i(i, 2) & "," & d_i(i, 3) & "," & d_i(i, 4) & ","
                 For ii As Integer = 0 To 4

@@ -38,9 +38,9 @@ Partial Public Class importExcel
                 Me.TextBoxMsg.Text = "xlsx 只能用 Microsoft.ACE.OLEDB.12.0 连接。"
                 Return
             End If
-            ' Indexes 5 and 6 are 14.0 and 15.0 in the designer's version list. This check and the
+            ' Indexes 4 to 6 are 12.0, 14.0 and 15.0 in the designer's version list. This check and the
             ' .xlsx check run only when the Jet option is chosen.
-            If Me.ComboBox1.SelectedIndex > 4 Then
+            If Me.ComboBox1.SelectedIndex > 3 Then
                 Me.TextBoxMsg.Text = "Microsoft.Jet.OLEDB.4.0 只能选择：8.0、9.0、10.0、11.0 (xls格式)"
                 Return
             End If
@@ -179,9 +179,10 @@ Partial Public Class importExcel
         Dim t_max_i As Integer = t_value.GetLength(0) - 1
         t_cols = t_value.GetLength(1) - 1
 
+        Dim sr As StreamWriter = Nothing
         Try
             ' Append is False, so an existing temp file of the same name is replaced.
-            Dim sr As New StreamWriter(t_temp, False, System.Text.Encoding.UTF8)
+            sr = New StreamWriter(t_temp, False, System.Text.Encoding.UTF8)
             For i = 0 To t_max_i
                 t_message = ""
                 For j = 0 To t_cols
@@ -209,6 +210,7 @@ Partial Public Class importExcel
             Me.ToolStripStatusLabel2.Text = t_loops
 
         Catch ex As Exception
+            If sr IsNot Nothing Then sr.Dispose()
             Me.ToolStripProgressBar1.Value = 0
             Me.TextBoxMsg.Text = "【错误】写入临时文件时：" & ex.Message.ToString()
             ReDim t_value(0, 0)
@@ -251,7 +253,7 @@ Partial Public Class importExcel
                 Me.TextBoxMsg.Text = "xlsx 只能用 Microsoft.ACE.OLEDB.12.0 连接。"
                 Return
             End If
-            If Me.ComboBox1.SelectedIndex > 4 Then
+            If Me.ComboBox1.SelectedIndex > 3 Then
                 Me.TextBoxMsg.Text = "Microsoft.Jet.OLEDB.4.0 只能选择：8.0、9.0、10.0、11.0 (xls格式)"
                 Return
             End If
@@ -438,7 +440,8 @@ Partial Public Class importExcel
     End Sub
 
     ''' <summary>
-    ''' The disabling branch also clears b_next, so each run starts without the next-step state.
+    ''' The disabling branch also clears b_next and b_stop, so each run starts without the next-step
+    ''' state or an earlier stop.
     ''' </summary>
     Public Sub buttonEnable(Optional ByVal b_e As Boolean = False)
         Me.GroupBox1.Enabled = b_e
@@ -450,6 +453,7 @@ Partial Public Class importExcel
         Else
             b_i = True
             b_next = False
+            b_stop = False
             Me.ButtonNext.Enabled = False
             Me.TextBoxMsg.Text = "请稍候..."
             Me.ToolStripStatusLabel1.Text = "处理中..."
@@ -469,14 +473,14 @@ Partial Public Class importExcel
         If t_s <> "" Then
             ' Drops the last path segment with its backslash, e.g. C:\data\book.xls becomes
             ' C:\data.
-            t_s = Regex.Replace(t_s, "(.[^\\+]*)$", "", RegexOptions.IgnoreCase)
+            t_s = Regex.Replace(t_s, "(.[^\\]*)$", "", RegexOptions.IgnoreCase)
         End If
 
         ' The folder of the last imported file wins over the text box when that file still exists.
         If Not myFilePaths.Import Is Nothing Then
             If File.Exists(myFilePaths.Import) Then
                 t_s = myFilePaths.Import
-                t_s = Regex.Replace(t_s, "(.[^\\+]*)$", "", RegexOptions.IgnoreCase)
+                t_s = Regex.Replace(t_s, "(.[^\\]*)$", "", RegexOptions.IgnoreCase)
             End If
         End If
         If t_s = "" Then t_s = "::{20D04FE0-3AEA-1069-A2D8-08002B30309D}"
@@ -595,11 +599,11 @@ Partial Public Class importExcel
         Dim t_key As Microsoft.Win32.RegistryKey
         ' Versions are probed newest first. The first InstallRoot whose Path plus Excel.exe exists
         ' ends Load without touching the driver controls.
-        For i As Integer = 0 To UBound(t_sarr) - 1
+        For i As Integer = 0 To UBound(t_sarr)
             t_key = t_Reg.OpenSubKey("SOFTWARE\Microsoft\Office\" & t_sarr(i) & "\Excel\InstallRoot", False)
 
             If Not t_key Is Nothing Then
-                t_s = t_key.GetValue("Path").ToString
+                t_s = t_key.GetValue("Path", "").ToString
                 If t_s <> "" Then
                     ' Path is joined to Excel.exe with no separator, so it must end with a
                     ' backslash.

@@ -118,7 +118,7 @@ Public Class importTask
                         ' space before splitting, e.g. "Road 5,Haidian" becomes Road 5 Haidian.
                         ' This must run before the quote removal below, which would otherwise
                         ' leave those commas to split the field.
-                        txtLine = Regex.Replace(txtLine, "\""(.[^\""]*)\,+(.[^\""]*)\""", "$1 $2", RegexOptions.IgnoreCase)
+                        txtLine = Regex.Replace(txtLine, "\""[^\""]*\""", Function(t_m As Match) Regex.Replace(t_m.Value, "\,+", " "))
                     End If
                     txtLine = Regex.Replace(txtLine, "[\""\']", "", RegexOptions.IgnoreCase)
                     t_v = txtLine.Split(myTasksTemp.txtFilter)
@@ -422,7 +422,7 @@ Public Class importTask
                 t_v = Trim(sr.ReadLine().ToString)
                 If Not t_v = "" Then
                     If myTasksTemp.SourceType = "txt" Then
-                        t_v = Regex.Replace(t_v, "\""(.[^\""]*)\,+(.[^\""]*)\""", "$1 $2", RegexOptions.IgnoreCase)
+                        t_v = Regex.Replace(t_v, "\""[^\""]*\""", Function(t_m As Match) Regex.Replace(t_m.Value, "\,+", " "))
                     End If
                     t_v = Regex.Replace(t_v, "[\""\']", "", RegexOptions.IgnoreCase)
                     t_a = t_v.Split(myTasksTemp.txtFilter)

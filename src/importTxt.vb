@@ -10,14 +10,14 @@ Public Class importTxt
         If Not myFileName = "" Then
             ' Strips the last backslash and everything after it, leaving the folder, e.g.
             ' "C:\data\a.csv" becomes "C:\data".
-            myFileName = System.Text.RegularExpressions.Regex.Replace(myFileName, "(.[^\\+]*)$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            myFileName = System.Text.RegularExpressions.Regex.Replace(myFileName, "(.[^\\]*)$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         End If
         ' A file from an earlier successful import, if it still exists, overrides the folder taken
         ' from the box.
         If Not myFilePaths.Import Is Nothing Then
             If System.IO.File.Exists(myFilePaths.Import) Then
                 myFileName = myFilePaths.Import
-                myFileName = System.Text.RegularExpressions.Regex.Replace(myFileName, "(.[^\\+]*)$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                myFileName = System.Text.RegularExpressions.Regex.Replace(myFileName, "(.[^\\]*)$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             End If
         End If
         If myFileName = "" Then

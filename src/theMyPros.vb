@@ -184,7 +184,7 @@ Public Class theMyPros
         If myDatasLoad.regionsIndexXY(i_xy) = True Then Exit Sub
         Dim a_ix() As String = {"ixOX", "ixOG", "ixOB", "ixOQ"}
         Try
-            rdbCmd.CommandText = "SELECT * FROM sqlite_master WHERE type = 'index' and name = '" & a_ix(i_xy) & "';"
+            rdbCmd.CommandText = "SELECT count(*) FROM sqlite_master WHERE type = 'index' and name = '" & a_ix(i_xy) & "';"
             If Convert.ToInt32(rdbCmd.ExecuteScalar()) < 1 Then
                 rdbCmd.CommandText = "CREATE INDEX " & a_ix(i_xy) & " on Regions (" & n_lng(i_xy) & ", " & n_lat(i_xy) & ");"
                 rdbCmd.ExecuteNonQuery()

@@ -71,6 +71,8 @@ Public Class ExcelTests
         Assert.StartsWith("工作表 = Shops$, 总行数 = 21" & vbCrLf & "id | name | address | city | tel | lat | lng | ", fx.TextBoxMsg.Text)
         Assert.Contains("1001 | 星光咖啡0号店 | 北京市朝阳区建国路1.. | 北京市 | 010-610010.. | 39.900000 | 116.400000 | ", fx.TextBoxMsg.Text)
 
+        ' A stop confirmed during an earlier load does not stop this save.
+        SetField(fx, "b_stop", True)
         ClickAndWait(fx, fx.ButtonNext)
         Assert.Equal("excel", theMyPros.myTasksTemp.SourceType)
         Assert.Equal("Shops$", theMyPros.myTasksTemp.TableName)

@@ -44,12 +44,16 @@ Public Class TaskFlowTests
     <Fact>
     Public Sub TextFileRunsFromImportToSavedSettings()
         Dim t_dir As String = NewFolder()
-        Dim fg As FormConfig = ImportToSettings(WriteShops(t_dir, "shops.csv", {0, 1, 2, 3, 4, 5, 6}), t_dir)
+        Dim t_csv As String = WriteShops(t_dir, "shops.csv", {0, 1, 2, 3, 4, 5, 6})
+        ' Quoted fields with a plain one between them, one of them holding a comma.
+        File.AppendAllText(t_csv, "1021,""星光咖啡21号店"",北京市朝阳区建国路31号,""北京市,朝阳区"",010-61001020,39.92,116.42" & vbLf)
+        Dim fg As FormConfig = ImportToSettings(t_csv, t_dir)
         Dim t_db As String = Path.Combine(t_dir, "shops_geo.db")
 
-        Assert.Equal(20, Rows(t_db, "select * from [tasks]").Count)
+        Assert.Equal(21, Rows(t_db, "select * from [tasks]").Count)
         Dim r As Object() = Rows(t_db, "select [SID],[Citys],[Titles],[Address],[XID],[LAT],[LNG],[B_GEO],[B_REF],[B_RID] from [tasks] where [ID] = 1")(0)
         Assert.Equal(New Object() {1001L, "北京市", "星光咖啡0号店", "北京市朝阳区建国路10号", 0L, 39.9D, 116.4D, 0L, 1L, 1L}, r)
+        Assert.Equal(New Object() {"北京市 朝阳区", "星光咖啡21号店", "北京市朝阳区建国路31号"}, Rows(t_db, "select [Citys],[Titles],[Address] from [tasks] where [ID] = 21")(0))
         Assert.Equal("3", Rows(t_db, "select [Values] from [cfg] where [ID] = 20")(0)(0))
 
         fg.ComboBoxMap.SelectedIndex = 1
@@ -184,9 +188,15 @@ Public Class TaskFlowTests
         ExportAs(fe, fe.RadioButton2)
         Assert.Equal(a_txt, File.ReadAllLines(Path.Combine(t_dir, "out.csv")))
 
-        ' KML holds only the rows with LAT > 0.
+        ' KML holds only the rows with LAT > 0, as well-formed XML whatever a name holds.
+        Using cn As New SQLiteConnection("Data Source=" & theMyPros.myTasks.files), cmd As New SQLiteCommand("update [tasks] set [Titles] = @t where [ID] = 5", cn)
+            cn.Open()
+            cmd.Parameters.AddWithValue("@t", "A & B <C>")
+            cmd.ExecuteNonQuery()
+        End Using
         ExportAs(fe, fe.RadioButton3)
         Dim t_kml As String = File.ReadAllText(Path.Combine(t_dir, "out.kml"))
+        Assert.Contains("<name>A &amp; B &lt;C&gt;</name>", System.Xml.Linq.XDocument.Parse(t_kml).ToString())
         Assert.Equal(18, System.Text.RegularExpressions.Regex.Matches(t_kml, "<Placemark>").Count)
         Assert.Contains("<Point><coordinates>116.4,39.9,0</coordinates></Point>", t_kml)
         Assert.DoesNotContain("<name>星光咖啡2号店</name>", t_kml)
