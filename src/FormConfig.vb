@@ -45,7 +45,7 @@ Public Class FormConfig
         ' -1 means no map was chosen; the save stops before opening the database.
         i_map = XCommons.getComboboxN(ComboBoxMap.Text)
         If i_map = -1 Then
-            TextBoxMsg.Text = "工作地图必须选择。"
+            onFormThread(Me, Sub() TextBoxMsg.Text = "工作地图必须选择。")
             Exit Sub
         End If
 
@@ -79,8 +79,7 @@ Public Class FormConfig
             s_type = Regex.Replace(s_type, "\,$", "", RegexOptions.IgnoreCase)
         End If
 
-        TextBoxMsg.Text = "连接任务文件中..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "连接任务文件中...")
 
         Dim factory As System.Data.Common.DbProviderFactory = _
             SQLiteFactory.Instance
@@ -98,14 +97,13 @@ Public Class FormConfig
             cn.Close()
             cn.Dispose()
 
-            TextBoxMsg.Text = "连接任务文件时失败：" & myTasks.files & vbNewLine & ex.Message.ToString
-            TextBoxMsg.ForeColor = Color.Red
+            onFormThread(Me, Sub() TextBoxMsg.Text = "连接任务文件时失败：" & myTasks.files & vbNewLine & ex.Message.ToString)
+            onFormThread(Me, Sub() TextBoxMsg.ForeColor = Color.Red)
             Exit Sub
         End Try
 
         Try
-            TextBoxMsg.Text = "开始保存..."
-            Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "开始保存...")
 
             ' Values are concatenated. i_map is an Integer and s_type holds only digits and
             ' commas.
@@ -120,8 +118,8 @@ Public Class FormConfig
             b_locked = True
             b_save = False
         Catch ex As Exception
-            TextBoxMsg.Text = "读写数据库时失败：" & myTasks.files & " 返回：" & ex.Message.ToString
-            TextBoxMsg.ForeColor = Color.Red
+            onFormThread(Me, Sub() TextBoxMsg.Text = "读写数据库时失败：" & myTasks.files & " 返回：" & ex.Message.ToString)
+            onFormThread(Me, Sub() TextBoxMsg.ForeColor = Color.Red)
         Finally
             cms.Dispose()
             cn.Close()
@@ -136,7 +134,7 @@ Public Class FormConfig
             myTasks.ExportLatLng = i_type
             myTasks.Configs = True
 
-            TextBoxMsg.Text = "保存OK"
+            onFormThread(Me, Sub() TextBoxMsg.Text = "保存OK")
 
             ' Only the Save-and-start path closes the form. b_next tells FormClosed to start the
             ' run, and clearing b_i lets FormClosing pass.
@@ -222,37 +220,36 @@ Public Class FormConfig
 
         ' Stays False unless the cfg table supplies a value.
         myTasks.Configs = False
-        ComboBoxMap.Items.Add(l_map(0))
-        ComboBoxMap.Items.Add(l_map(1))
+        onFormThread(Me, Sub() ComboBoxMap.Items.Add(l_map(0)))
+        onFormThread(Me, Sub() ComboBoxMap.Items.Add(l_map(1)))
         ' ii is the index of the last combo item; the two Google entries fill indexes 0 and 1, so
         ' each keyed map gets the next index.
         ii = 1
 
         If myMapsAPIs.Enable = False Then
-            LabelNotes.Text = "未配置地图 API KEY，某些地图未启用。"
-            LabelNotes.Show()
+            onFormThread(Me, Sub() LabelNotes.Text = "未配置地图 API KEY，某些地图未启用。")
+            onFormThread(Me, Sub() LabelNotes.Show())
         Else
-            LabelNotes.Hide()
+            onFormThread(Me, Sub() LabelNotes.Hide())
             If myMapsAPIs.baidu <> "" Then
                 ii += 1
-                ComboBoxMap.Items.Add(l_map(2))
+                onFormThread(Me, Sub() ComboBoxMap.Items.Add(l_map(2)))
                 i_map(2) = ii
             End If
             If myMapsAPIs.qq <> "" Then
                 ii += 1
-                ComboBoxMap.Items.Add(l_map(3))
+                onFormThread(Me, Sub() ComboBoxMap.Items.Add(l_map(3)))
                 i_map(3) = ii
             End If
             If myMapsAPIs.amap <> "" Then
                 ii += 1
-                ComboBoxMap.Items.Add(l_map(4))
+                onFormThread(Me, Sub() ComboBoxMap.Items.Add(l_map(4)))
                 i_map(4) = ii
             End If
 
         End If
 
-        TextBoxMsg.Text = "连接任务文件中..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "连接任务文件中...")
 
         Try
             cn.ConnectionString = "Data Source=" & myTasks.files
@@ -264,14 +261,13 @@ Public Class FormConfig
             cn.Close()
             cn.Dispose()
 
-            TextBoxMsg.Text = "连接任务文件时失败：" & myTasks.files & vbNewLine & ex.Message.ToString
-            TextBoxMsg.ForeColor = Color.Red
+            onFormThread(Me, Sub() TextBoxMsg.Text = "连接任务文件时失败：" & myTasks.files & vbNewLine & ex.Message.ToString)
+            onFormThread(Me, Sub() TextBoxMsg.ForeColor = Color.Red)
             Exit Sub
         End Try
 
         b_result_ok = False
-        TextBoxMsg.Text = "连接配置中..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "连接配置中...")
 
         p_cnt = 0
         i_geoed = 0
@@ -312,7 +308,7 @@ Public Class FormConfig
                                 ' lists only maps whose API key is set. Example: with only the
                                 ' amap key set, the items are 0, 1 and amap, so i_map(4) = 2.
                                 ' Codes 2–4 without a key keep index 0.
-                                ComboBoxMap.SelectedIndex = i_map(tmp)
+                                onFormThread(Me, Sub() ComboBoxMap.SelectedIndex = i_map(tmp))
                                 myTasks.GeoMaps = tmp
                             End If
                         Case SQL_LNG.Lat_Lng
@@ -322,23 +318,23 @@ Public Class FormConfig
                                 tmp = "," & tmp & ","
                                 If tmp.IndexOf(",0,") <> -1 Then
                                     myTasks.ExportLatLng(0) = 0
-                                    CheckBox0.Checked = True
+                                    onFormThread(Me, Sub() CheckBox0.Checked = True)
                                 End If
                                 If tmp.IndexOf(",1,") <> -1 Then
                                     myTasks.ExportLatLng(1) = 1
-                                    CheckBox1.Checked = True
+                                    onFormThread(Me, Sub() CheckBox1.Checked = True)
                                 End If
                                 If tmp.IndexOf(",2,") <> -1 Then
                                     myTasks.ExportLatLng(2) = 2
-                                    CheckBox2.Checked = True
+                                    onFormThread(Me, Sub() CheckBox2.Checked = True)
                                 End If
                                 If tmp.IndexOf(",3,") <> -1 Then
                                     myTasks.ExportLatLng(3) = 3
-                                    CheckBox3.Checked = True
+                                    onFormThread(Me, Sub() CheckBox3.Checked = True)
                                 End If
                                 If tmp.IndexOf(",4,") <> -1 Then
                                     myTasks.ExportLatLng(4) = 4
-                                    CheckBox4.Checked = True
+                                    onFormThread(Me, Sub() CheckBox4.Checked = True)
                                 End If
                             End If
                         Case SQL_LNG.Configs
@@ -353,8 +349,7 @@ Public Class FormConfig
             dr.Close()
 
             ReDim t_d(0, 0)
-            TextBoxMsg.Text = "统计任务总数中..."
-            Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "统计任务总数中...")
 
             sqlQuery = "select count(*) from [tasks]"
             cms.CommandText = sqlQuery
@@ -365,8 +360,7 @@ Public Class FormConfig
             i_geoed = Convert.ToInt32(cms.ExecuteScalar)
 
             If p_cnt > 0 Then
-                TextBoxMsg.Text = "读取前 10,000 条..."
-                Application.DoEvents()
+                onFormThread(Me, Sub() TextBoxMsg.Text = "读取前 10,000 条...")
 
                 ' The preview reads at most 10,000 rows. t_d gets one extra row for column names.
                 ' Example: p_cnt = 250 gives t_d(250, n-1), which is 251 rows.
@@ -396,22 +390,21 @@ Public Class FormConfig
                 End If
                 dr.Close()
 
-                LabelTitles.Text += " (总行数 = " & p_cnt & ", 以下预览 = " & (t_d.GetLength(0) - 1) & ", 导入之源数据 = " & l_type(myTasks.GeoType) & ")"
-                TextBoxMsg.Text = "显示预览数据中...请稍候..."
-                Application.DoEvents()
+                onFormThread(Me, Sub() LabelTitles.Text += " (总行数 = " & p_cnt & ", 以下预览 = " & (t_d.GetLength(0) - 1) & ", 导入之源数据 = " & l_type(myTasks.GeoType) & ")")
+                onFormThread(Me, Sub() TextBoxMsg.Text = "显示预览数据中...请稍候...")
 
                 ' Queued with BeginInvoke so the grid is filled after this method returns.
                 Me.BeginInvoke(New InvokeDelegate(AddressOf showTheDataView))
             Else '无任务?
-                TextBoxMsg.Text = "空白任务, 设置任务选项后，可在地图上搜索或地图上点击人工创建数据。"
+                onFormThread(Me, Sub() TextBoxMsg.Text = "空白任务, 设置任务选项后，可在地图上搜索或地图上点击人工创建数据。")
                 ' Same reset as in showTheDataView, for a task with no rows.
                 b_save = False
                 If myTasks.GeoType >= 3 Then
-                    ButtonNext.Enabled = False
+                    onFormThread(Me, Sub() ButtonNext.Enabled = False)
                 End If
             End If
         Catch ex As Exception
-            TextBoxMsg.Text = "读取配置表时出错：" & ex.Message.ToString()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "读取配置表时出错：" & ex.Message.ToString())
         Finally
             cms.Dispose()
             cn.Close()
@@ -421,8 +414,7 @@ Public Class FormConfig
 
     Public Sub ThreadProcTask()
         ' Setting b_i here makes FormClosing refuse to close while the task runs.
-        buttonEnable(False)
-        Application.DoEvents()
+        onFormThread(Me, Sub() buttonEnable(False))
 
         Select Case x_id
             Case 10 '载入编辑任务，填充面板
@@ -432,10 +424,10 @@ Public Class FormConfig
             Case 21
                 saveTheCfg()
             Case Else
-                TextBoxMsg.Text = "没有指定线程任务ID"
+                onFormThread(Me, Sub() TextBoxMsg.Text = "没有指定线程任务ID")
         End Select
 
-        buttonEnable(True)
+        onFormThread(Me, Sub() buttonEnable(True))
 
         System.GC.Collect()
     End Sub

@@ -21,7 +21,7 @@ Public Class FormCreates
         Try
             SQLiteConnection.CreateFile(theMyPros.myTasksTemp.files)
         Catch ex As Exception
-            TextBoxMsg.Text = "创建任务数据库时失败：" & theMyPros.myTasksTemp.files & vbCrLf & ex.Message.ToString
+            onFormThread(Me, Sub() TextBoxMsg.Text = "创建任务数据库时失败：" & theMyPros.myTasksTemp.files & vbCrLf & ex.Message.ToString)
             Return
         End Try
         Dim axFactory As System.Data.Common.DbProviderFactory = System.Data.SQLite.SQLiteFactory.Instance
@@ -36,21 +36,18 @@ Public Class FormCreates
         Catch ex As Exception
             axCmd.Dispose()
             axConn.Dispose()
-            TextBoxMsg.Text = "连接任务数据库时失败：" & theMyPros.myTasksTemp.files & vbCrLf & ex.Message.ToString
+            onFormThread(Me, Sub() TextBoxMsg.Text = "连接任务数据库时失败：" & theMyPros.myTasksTemp.files & vbCrLf & ex.Message.ToString)
             Return
         End Try
         '
         Try
             '创建表
-            TextBoxMsg.Text = "创建表...[cfg]..."
-            ' This lets the status text paint before the statement runs.
-            Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "创建表...[cfg]...")
             axCmd.CommandText = "create table [cfg] ([ID] INTEGER NOT NULL PRIMARY KEY,"
             axCmd.CommandText += "[Values] TEXT(255) NOT NULL DEFAULT 0"
             axCmd.CommandText += ")"
             axCmd.ExecuteNonQuery()
-            TextBoxMsg.Text = "创建表...[tasks]..."
-            Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "创建表...[tasks]...")
             axCmd.CommandText = "create table [tasks] ([ID] INTEGER NOT NULL PRIMARY KEY,"
             axCmd.CommandText += "[SID] INTEGER NOT NULL DEFAULT 0,"
             axCmd.CommandText += "[Citys] TEXT(50) NOT NULL DEFAULT 0,"
@@ -128,12 +125,12 @@ Public Class FormCreates
 
             b_st = True
             ' The elapsed time is in whole seconds.
-            TextBoxMsg.Text = "ok" & vbCrLf & theMyPros.myTasksTemp.files & vbCrLf & "耗时 = " & DateDiff("s", startCreatesTime, Now) & " 秒"
+            onFormThread(Me, Sub() TextBoxMsg.Text = "ok" & vbCrLf & theMyPros.myTasksTemp.files & vbCrLf & "耗时 = " & DateDiff("s", startCreatesTime, Now) & " 秒")
 
         Catch ex As Exception
 
             b_st = False
-            TextBoxMsg.Text = "读写数据库时失败：" & theMyPros.myTasksTemp.files & vbCrLf & ex.Message.ToString
+            onFormThread(Me, Sub() TextBoxMsg.Text = "读写数据库时失败：" & theMyPros.myTasksTemp.files & vbCrLf & ex.Message.ToString)
         Finally
             axCmd.Dispose()
             axConn.Close()
@@ -145,14 +142,11 @@ Public Class FormCreates
 
     Public Delegate Sub InvokeDelegate()
     Sub ThreadProcTask() '线程主程序
-        ' This disables both buttons and marks the task as running before any work starts.
-        buttonEnable(False)
-        Application.DoEvents()
         Select Case x_id
             Case 10
                 taskCreateFiles()
             Case Else
-                TextBoxMsg.Text = "没有指定线程任务ID"
+                onFormThread(Me, Sub() TextBoxMsg.Text = "没有指定线程任务ID")
         End Select
         ' The status values must be read before buttonEnable(True), which resets b_st, b_i and
         ' x_id. On success the form is closed instead, so b_st is still True when FormClosed picks
@@ -162,7 +156,7 @@ Public Class FormCreates
             ' BeginInvoke rather than called here.
             Me.BeginInvoke(New InvokeDelegate(AddressOf closeTheForms))
         Else
-            buttonEnable(True)
+            onFormThread(Me, Sub() buttonEnable(True))
         End If
         System.GC.Collect()
     End Sub
@@ -311,6 +305,9 @@ Public Class FormCreates
         theMyPros.myTasksTemp.files = myfile
         ' The value 10 is the only x_id that ThreadProcTask maps to taskCreateFiles.
         x_id = 10
+        ' Both buttons are disabled and the task marked as running before the thread starts, so a
+        ' second click cannot start a second task.
+        buttonEnable(False)
         x_t = New Thread(AddressOf ThreadProcTask)
         x_t.Start()
     End Sub

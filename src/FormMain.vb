@@ -22,19 +22,18 @@ Public Class FormMain
 
     Public Sub ThreadProcTask()
         b_i = True
-        myTaskEnables(False)
-        Application.DoEvents()
+        onFormThread(Me, Sub() myTaskEnables(False))
 
         Select Case x_id
             Case 11 '坐标转换和地区
                 taskGeocoding()
             Case Else
-                TextBoxMsg.Text = "没有指定线程任务ID"
+                onFormThread(Me, Sub() TextBoxMsg.Text = "没有指定线程任务ID")
         End Select
 
         x_id = 0
         b_i = False
-        myTaskEnables(True)
+        onFormThread(Me, Sub() myTaskEnables(True))
         System.GC.Collect()
     End Sub
 
@@ -85,8 +84,7 @@ Public Class FormMain
     ''' </summary>
     Public Sub taskGeocoding()
         Dim t_s As DateTime = Now
-        TextBoxMsg.Text = "读取任务配置..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "读取任务配置...")
         If readTasksConfig() = 0 Then Exit Sub
 
         Dim cn As System.Data.Common.DbConnection = SQLiteFactory.Instance.CreateConnection()
@@ -100,7 +98,7 @@ Public Class FormMain
         Catch ex As Exception
             cms.Dispose()
             cn.Dispose()
-            TextBoxMsg.Text = "连接任务文件时失败：" & myTasks.files & vbNewLine & ex.Message.ToString
+            onFormThread(Me, Sub() TextBoxMsg.Text = "连接任务文件时失败：" & myTasks.files & vbNewLine & ex.Message.ToString)
             Exit Sub
         End Try
 
@@ -138,16 +136,16 @@ Public Class FormMain
             End While
             dr.Close()
 
-            ToolStripStatusLabel3.Text = i_n
-            ToolStripProgressBar1.Maximum = i_n * 5 + 1
-            ToolStripProgressBar1.Value = 0
+            onFormThread(Me, Sub() ToolStripStatusLabel3.Text = i_n)
+            onFormThread(Me, Sub() ToolStripProgressBar1.Maximum = i_n * 5 + 1)
+            onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
             Dim i_x, i_b, i_s As Integer
             Dim a_b(19) As Integer
             Dim t_pts As String
             Dim a_r(), a_lngs(), a_lats() As String
             For k As Integer = 0 To 4
                 If myTasks.ExportLatLng(k) <> k Then Continue For
-                TextBoxMsg.Text = "转换坐标到 " & n_lat(k) & "/" & n_lng(k) & "..."
+                onFormThread(Me, Sub() TextBoxMsg.Text = "转换坐标到 " & n_lat(k) & "/" & n_lng(k) & "...")
                 For i_s = 0 To 4
                     ' Mapbar is computed from the WGS84 pair only.
                     i_b = 0
@@ -184,9 +182,8 @@ Public Class FormMain
                             End If
                             i_b = 0
                             t_pts = ""
-                            ToolStripStatusLabel2.Text = i_x + 1
-                            ToolStripProgressBar1.Value = k * i_n + i_x + 1
-                            Application.DoEvents()
+                            onFormThread(Me, Sub() ToolStripStatusLabel2.Text = i_x + 1)
+                            onFormThread(Me, Sub() ToolStripProgressBar1.Value = k * i_n + i_x + 1)
                         End If
                     Next
                 Next
@@ -221,8 +218,7 @@ Public Class FormMain
             If i_addr > 0 Then t_msg &= vbNewLine & "只有地址的 " & i_addr & " 行需要地图搜索，暂不支持，仍待解析。"
 
             '地区
-            TextBoxMsg.Text = t_msg & vbNewLine & "加载地区库..."
-            Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = t_msg & vbNewLine & "加载地区库...")
             initDataRegions()
             If Not myDatasLoad.regions Then
                 t_msg &= vbNewLine & "没有地区库文件，跳过地区标记。" & myDatasLoad.errMessages
@@ -276,14 +272,14 @@ Public Class FormMain
                 dbTrans.Commit()
                 t_msg &= vbNewLine & "地区标记 = " & i_rid & " 行"
             End If
-            TextBoxMsg.Text = t_msg & vbNewLine & "耗时 = " & DateDiff("s", t_s, Now) & " 秒"
+            onFormThread(Me, Sub() TextBoxMsg.Text = t_msg & vbNewLine & "耗时 = " & DateDiff("s", t_s, Now) & " 秒")
         Catch ex As Exception
-            TextBoxMsg.Text = t_msg & vbNewLine & "读写数据库时失败：" & ex.Message.ToString
+            onFormThread(Me, Sub() TextBoxMsg.Text = t_msg & vbNewLine & "读写数据库时失败：" & ex.Message.ToString)
         Finally
             cms.Dispose()
             cn.Close()
             cn.Dispose()
-            ToolStripProgressBar1.Value = 0
+            onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
         End Try
         playSoundDones()
     End Sub

@@ -31,8 +31,11 @@ Public Class FormMyLogin
     ''' <remarks></remarks>
     Public Sub ThreadProLogin()
         '传递参数
-        Dim t_act As String = TextBoxAccount.Text
-        Dim t_pas As String = TextBoxPass.Text
+        Dim t_act As String = "", t_pas As String = ""
+        onFormThread(Me, Sub()
+                             t_act = TextBoxAccount.Text
+                             t_pas = TextBoxPass.Text
+                         End Sub)
         If t_act = "" OrElse t_pas = "" Then
             C_MSG_ST = 1
             C_MSG = "账号或密码不能为空"
@@ -76,7 +79,7 @@ Public Class FormMyLogin
         Else '没有OK的情况处理。
             C_MSG = "错误代码 " & t_msg_int & " = " & theMyPros.getStatus(t_msg_int) & vbCrLf & t_msg_res
             If t_msg_int = "501" Then
-                TextBoxPass.Text = ""
+                onFormThread(Me, Sub() TextBoxPass.Text = "")
             End If
             GoTo 1000
         End If
@@ -109,7 +112,7 @@ Public Class FormMyLogin
         If theMyPros.myUserInfo.enable Then
             C_MSG = "该账号已被锁定, 请联络客服解封。http://www.elvovo.example"
             Me.BeginInvoke(New InvokeDelegate(AddressOf showTheErrorMsg))
-            FormMain.Enabled = False
+            onFormThread(Me, Sub() FormMain.Enabled = False)
             Return
         End If
         If theMyPros.myUserInfo.oid < 0 Then
@@ -125,7 +128,7 @@ Public Class FormMyLogin
         If theMyPros.myUserInfo.status Then
             C_MSG = "订阅(" & theMyPros.myUserInfo.oid & ")已被锁定, 请联络客服解封。http://www.elvovo.example"
             Me.BeginInvoke(New InvokeDelegate(AddressOf showTheErrorMsg))
-            FormMain.Enabled = False
+            onFormThread(Me, Sub() FormMain.Enabled = False)
             Return
         End If
 
@@ -151,7 +154,7 @@ Public Class FormMyLogin
     End Sub
     Public Sub ThreadProStart()
         B_BUTTON = False
-        buttonEnable()
+        onFormThread(Me, Sub() buttonEnable())
         '检查是否能得到一个线程ID
         Select Case x_id
             Case 10
@@ -162,7 +165,7 @@ Public Class FormMyLogin
                 Me.BeginInvoke(New InvokeDelegate(AddressOf showTheErrorMsg))
         End Select
         B_BUTTON = True
-        buttonEnable()
+        onFormThread(Me, Sub() buttonEnable())
     End Sub
     ''' <summary>
     ''' 提交数据到服务器，处理并返回处理结果。
@@ -213,7 +216,6 @@ Public Class FormMyLogin
             TextBoxAccount.Text = theMyPros.myUserInfo.account
             TextBoxAccount.Enabled = False
         End If
-        Control.CheckForIllegalCrossThreadCalls = False '不捕获所有线程交叉异常
     End Sub
 
     Private Sub ButtonLogin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonLogin.Click

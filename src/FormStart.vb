@@ -26,8 +26,7 @@ Public Class FormStart
         theMyPros.myUserInfo.expire = "1900-01-01"
 
         If My.Computer.Network.IsAvailable Then
-            Me.LabelMsg.Text = "检查最新版本..."
-            Application.DoEvents()
+            onFormThread(Me, Sub() Me.LabelMsg.Text = "检查最新版本...")
             myPage = getHTTPPage("http://app.mapupdates.example/updates/get.ashx?id=1", "UTF-8", "")
 
             If isTest("\<status\>(.[^\<\>]*)\<\/status\>", myPage, False) Then
@@ -40,45 +39,39 @@ Public Class FormStart
                         Try
                             My.Computer.Network.DownloadFile("http://app.mapupdates.example/updates/1/xGeocodingUpdate.exe", Application.StartupPath & "\xGeocodingUpdate.exe", "", "", False, 60000, True)
                         Catch ex As Exception
-                            Me.LabelMsg.Text = "下载更新主程式失败：" & ex.Message.ToString
-                            Application.DoEvents()
+                            onFormThread(Me, Sub() Me.LabelMsg.Text = "下载更新主程式失败：" & ex.Message.ToString)
                             Me.BeginInvoke(New InvokeDelegate(AddressOf taskClose))
                             Exit Sub
                         End Try
                         If IO.File.Exists(Application.StartupPath & "\xGeocodingUpdate.exe") Then
                             Try
-                                Me.LabelMsg.Text = "启动升级程式..."
-                                Application.DoEvents()
+                                onFormThread(Me, Sub() Me.LabelMsg.Text = "启动升级程式...")
                                 System.Diagnostics.Process.Start(Application.StartupPath & "\xGeocodingUpdate.exe")
                                 System.Environment.Exit(0)
                             Catch ex As Exception
-                                Me.LabelMsg.Text = "未能启动升级程式，请手工启动：" & Application.StartupPath & "\xGeocodingUpdate.exe"
+                                onFormThread(Me, Sub() Me.LabelMsg.Text = "未能启动升级程式，请手工启动：" & Application.StartupPath & "\xGeocodingUpdate.exe")
                                 Me.BeginInvoke(New InvokeDelegate(AddressOf taskClose))
                                 Exit Sub
                             End Try
                         End If
                     End If
                 Else
-                    Me.LabelMsg.Text = "检查更新失败..." & returnStatus & "(" & theMyPros.getStatus(returnStatus) & ")"
-                    Application.DoEvents()
+                    onFormThread(Me, Sub() Me.LabelMsg.Text = "检查更新失败..." & returnStatus & "(" & theMyPros.getStatus(returnStatus) & ")")
                     System.Threading.Thread.Sleep(2000)
                 End If
 
             Else
-                Me.LabelMsg.Text = "检查更新失败..."
-                Application.DoEvents()
+                onFormThread(Me, Sub() Me.LabelMsg.Text = "检查更新失败...")
                 System.Threading.Thread.Sleep(2000)
             End If
             If theMyPros.appStop Then
-                Me.LabelMsg.Text = "暂停服务！"
-                Application.DoEvents()
+                onFormThread(Me, Sub() Me.LabelMsg.Text = "暂停服务！")
                 Me.BeginInvoke(New InvokeDelegate(AddressOf taskClose))
                 Exit Sub
             End If
 
             myWebUrl = myWebs & "newfiles.txt"
-            Me.LabelMsg.Text = "同步最新文件..."
-            Application.DoEvents()
+            onFormThread(Me, Sub() Me.LabelMsg.Text = "同步最新文件...")
             myPage = getHTTPPage(myWebUrl, "UTF-8", "")
             If myPage.IndexOf("[") <> -1 Then
                 Dim myReg As Regex = New Regex("\[(.[^\,\[]*)\,(.[^\,]*)\,(.[^\,]*)\,(.[^\,\]]*)\]")
@@ -92,8 +85,7 @@ Public Class FormStart
                         myfile = Application.StartupPath & "\" & myMatch.Groups(4).ToString & "\" & myMatch.Groups(2).ToString & "_" & myMatch.Groups(3).ToString & "." & myMatch.Groups(1).ToString
 
                         myWebUrl = myWebs & "files/" & myMatch.Groups(2).ToString & "_" & myMatch.Groups(3).ToString & "." & myMatch.Groups(1).ToString
-                        Me.LabelMsg.Text = "检查文件版本..."
-                        Application.DoEvents()
+                        onFormThread(Me, Sub() Me.LabelMsg.Text = "检查文件版本...")
 
                         ' Only a listed file that stays inside the program's folder is synchronised.
                         If Not System.IO.File.Exists(myfile) AndAlso Path.GetFullPath(myfile.Replace("\", Path.DirectorySeparatorChar)).StartsWith(Path.GetFullPath(myStartPaths) & Path.DirectorySeparatorChar) Then
@@ -103,20 +95,17 @@ Public Class FormStart
                                     System.IO.File.Delete(mysFiles(mysI))
                                 Next
                             End If
-                            Me.LabelMsg.Text = "下载新文件中..."
-                            Application.DoEvents()
+                            onFormThread(Me, Sub() Me.LabelMsg.Text = "下载新文件中...")
                             My.Computer.Network.DownloadFile(myWebUrl, myfile, "", "", False, 60000, True)
                         End If
 
                         myMatch = myMatch.NextMatch()
                     End While
                 Catch ex As Exception
-                    Me.LabelMsg.Text = "下载新文件时失败, 跳过更新..." & ex.Message.ToString
-                    Application.DoEvents()
+                    onFormThread(Me, Sub() Me.LabelMsg.Text = "下载新文件时失败, 跳过更新..." & ex.Message.ToString)
                 End Try
             Else
-                Me.LabelMsg.Text = "获取同步清单失败, 跳过更新..."
-                Application.DoEvents()
+                onFormThread(Me, Sub() Me.LabelMsg.Text = "获取同步清单失败, 跳过更新...")
             End If
 
             '自动登录
@@ -131,8 +120,7 @@ Public Class FormStart
                         If IsDate(myDate) Then
                             If DateDiff("d", myDate, Now) < 15 Then
                                 '执行登录
-                                Me.LabelMsg.Text = "尝试自动登录..."
-                                Application.DoEvents()
+                                onFormThread(Me, Sub() Me.LabelMsg.Text = "尝试自动登录...")
                                 myWebUrl = "get=" & HttpUtility.UrlEncode(myEncrypts("[account=" & myAccount & "][pass=" & myPass & "][pid=1]", theMyPros.AES_KEY_WEB, theMyPros.AES_IV_WEB), System.Text.Encoding.GetEncoding("utf-8")) & "&tests=" & Now.ToString("yyyyMMddHHmmss")
                                 myPage = postHTTPPage(theMyPros.URL_WEB & "login.ashx", myWebUrl, "", "UTF-8")
                                 If myPage <> "" Then
@@ -166,15 +154,13 @@ Public Class FormStart
         End If
 
         '自动加载
-        Me.LabelMsg.Text = "加载地图API Key..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() Me.LabelMsg.Text = "加载地图API Key...")
         theMyPros.myFilePaths.MapsApiKey = Application.StartupPath & "\cfgMapsAPIKey.ini"
         theMyPros.myFilePaths.Regions = theMyPros.getMyFilesNewVers(Application.StartupPath & "\xdb", "region_156_*.dbg")
         theMyPros.myMapsAPIs.Enable = False
         theMyPros.initMapsAPIKey()
 
-        Me.LabelMsg.Text = "配置参数..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() Me.LabelMsg.Text = "配置参数...")
         theMyPros.myDatasLoad.regions = False
         theMyPros.myDatasLoad.regionsIndex = False
         theMyPros.myDatasLoad.regionsIndexXY = New Boolean(4) {}
@@ -196,8 +182,7 @@ Public Class FormStart
 
 
         If theMyPros.myUserInfo.enable = True Then
-            Me.LabelMsg.Text = "账户已被锁定"
-            Application.DoEvents()
+            onFormThread(Me, Sub() Me.LabelMsg.Text = "账户已被锁定")
             System.Threading.Thread.Sleep(10000)
         End If
 
@@ -231,7 +216,6 @@ Public Class FormStart
 #End Region
 
     Private Sub FormStart_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.CheckForIllegalCrossThreadCalls = False
         If UBound(System.Diagnostics.Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName)) > 0 Then
             Me.Close()
             Exit Sub

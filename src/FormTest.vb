@@ -22,8 +22,7 @@ Public Class FormTest
 
 
     Public Sub testTaskZoom()
-        TextBoxMsg.Text = "连接任务文件中..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "连接任务文件中...")
 
         Dim t_begin As DateTime = Now()
 
@@ -43,8 +42,8 @@ Public Class FormTest
             cmd.Dispose()
             cnn.Close()
             cnn.Dispose()
-            TextBoxMsg.Text = "连接任务文件时失败：" & theMyPros.myTasks.files & vbCrLf & ex.Message.ToString
-            TextBoxMsg.ForeColor = Color.Red
+            onFormThread(Me, Sub() TextBoxMsg.Text = "连接任务文件时失败：" & theMyPros.myTasks.files & vbCrLf & ex.Message.ToString)
+            onFormThread(Me, Sub() TextBoxMsg.ForeColor = Color.Red)
             Exit Sub
         End Try
 
@@ -85,8 +84,7 @@ Public Class FormTest
             cmd.CommandText = "update [tasks] set [Zoom] = " & CStr(old_Zoom + 1)
             cmd.ExecuteNonQuery()
             ' Elapsed seconds are shown as a time of day, e.g. 75 seconds displays as 0:01:15.
-            TextBoxMsg.Text = "清空重置...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0")
-            Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "清空重置...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0"))
 
             datetime_t = Now
             ' Only the lowest ID of each distinct latitude/longitude pair drops to 14, so exact
@@ -99,8 +97,7 @@ Public Class FormTest
             ' candidates.
             cmd.CommandText = "update [tasks] set [Zoom] = 20 where [" & t_lat & "] = 0 or [" & t_lng & "] = 0"
             cmd.ExecuteNonQuery()
-            TextBoxMsg.Text = "筛选重复值...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0")
-            Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "筛选重复值...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0"))
 
             datetime_t = Now
             ' In SQLite, LIMIT 1,1 skips the first row and returns the second, so this takes the
@@ -163,8 +160,7 @@ Public Class FormTest
                 End If
             Next
             cmd.Parameters.Clear()
-            TextBoxMsg.Text = "设置最大4个点...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0")
-            Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "设置最大4个点...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0"))
 
             M_indexs = New Integer() {2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14}
             For I = 1 To 12
@@ -175,8 +171,7 @@ Public Class FormTest
                 ' The candidate count shrinks after each level, because promoted rows no longer
                 ' have Zoom = 14. When it reaches 0, the remaining levels are skipped.
                 I_POINT = Convert.ToInt32(cmd.ExecuteScalar())
-                TextBoxMsg.Text &= vbCrLf & vbCrLf & "统计全部" & CStr(I_LEVEL) & "级数据..." & CStr(I_POINT) & "...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0")
-                Application.DoEvents()
+                onFormThread(Me, Sub() TextBoxMsg.Text &= vbCrLf & vbCrLf & "统计全部" & CStr(I_LEVEL) & "级数据..." & CStr(I_POINT) & "...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0"))
 
                 If I_POINT > 0 Then
 
@@ -203,8 +198,7 @@ Public Class FormTest
                     End If
                     reader.Close()
 
-                    TextBoxMsg.Text &= vbCrLf & "获取全部" & CStr(I_LEVEL) & "级数据..." & CStr(I_POINT) & "...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0")
-                    Application.DoEvents()
+                    onFormThread(Me, Sub() TextBoxMsg.Text &= vbCrLf & "获取全部" & CStr(I_LEVEL) & "级数据..." & CStr(I_POINT) & "...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0"))
 
                     datetime_t = Now
                     ARY_BAN = ","
@@ -233,8 +227,7 @@ Public Class FormTest
                             End If
                         End If
                     Next
-                    TextBoxMsg.Text &= vbCrLf & "计算 Geohash 码..." & CStr(I_LEVEL) & "级=" & CStr(C_LEVEL) & "...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0")
-                    Application.DoEvents()
+                    onFormThread(Me, Sub() TextBoxMsg.Text &= vbCrLf & "计算 Geohash 码..." & CStr(I_LEVEL) & "级=" & CStr(C_LEVEL) & "...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0"))
 
 
                     datetime_t = Now
@@ -250,16 +243,14 @@ Public Class FormTest
                         End If
                     Next
                     cmd.Parameters.Clear()
-                    TextBoxMsg.Text &= vbCrLf & "保存 Geohash 码..." & CStr(I_LEVEL) & "级=" & CStr(C_LEVEL) & "...结果写入数据库...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0")
-                    Application.DoEvents()
+                    onFormThread(Me, Sub() TextBoxMsg.Text &= vbCrLf & "保存 Geohash 码..." & CStr(I_LEVEL) & "级=" & CStr(C_LEVEL) & "...结果写入数据库...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0"))
 
 
                     datetime_t = Now
                     ' This index only speeds up the GROUP BY [REF] that follows.
                     cmd.CommandText = "CREATE INDEX [IX_REF] on [tasks] ([REF])"
                     cmd.ExecuteNonQuery()
-                    TextBoxMsg.Text &= vbCrLf & "创建 Geohash 索引..." & CStr(I_LEVEL) & "..." & CStr(M_ids.Length) & "...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0")
-                    Application.DoEvents()
+                    onFormThread(Me, Sub() TextBoxMsg.Text &= vbCrLf & "创建 Geohash 索引..." & CStr(I_LEVEL) & "..." & CStr(M_ids.Length) & "...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0"))
 
                     datetime_t = Now
                     ' Within each REF group of candidates, the lowest ID is promoted and so leaves
@@ -268,18 +259,16 @@ Public Class FormTest
                     ' so this pass changes nothing.
                     cmd.CommandText = "update [tasks] set [Zoom] = " & CStr(M_indexs(I_LEVEL)) & " where [ID] in (select min([id]) from [tasks] where [Zoom] = " & CStr(old_Zoom) & " group by [REF])"
                     cmd.ExecuteNonQuery()
-                    TextBoxMsg.Text &= vbCrLf & "更新 xoom值 = " & CStr(I_LEVEL) & "...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0")
-                    Application.DoEvents()
+                    onFormThread(Me, Sub() TextBoxMsg.Text &= vbCrLf & "更新 xoom值 = " & CStr(I_LEVEL) & "...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0"))
 
                     datetime_t = Now
                     ' The index must be dropped before the next level, because the next CREATE
                     ' INDEX with the same name would otherwise fail and roll back the whole run.
                     cmd.CommandText = "DROP INDEX [IX_REF]"
                     cmd.ExecuteNonQuery()
-                    TextBoxMsg.Text &= vbCrLf & "删除索引...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0")
+                    onFormThread(Me, Sub() TextBoxMsg.Text &= vbCrLf & "删除索引...耗时 = " & DateAdd("s", DateDiff("s", datetime_t, Now()), "0:0:0"))
 
-                    TextBoxMsg.Text &= vbCrLf & "计算 Zoom ..." & CStr(M_indexs(I_LEVEL)) & "...完成..."
-                    Application.DoEvents()
+                    onFormThread(Me, Sub() TextBoxMsg.Text &= vbCrLf & "计算 Zoom ..." & CStr(M_indexs(I_LEVEL)) & "...完成...")
 
                     datetime_t = Now
                 End If
@@ -288,20 +277,20 @@ Public Class FormTest
             '---End     Next
 
             mysqltrans.Commit()
-            TextBoxMsg.Text &= vbCrLf & "保存 Zoom 完成"
+            onFormThread(Me, Sub() TextBoxMsg.Text &= vbCrLf & "保存 Zoom 完成")
         Catch ex As Exception
             mysqltrans.Rollback()
-            TextBoxMsg.Text &= vbCrLf & "读写数据库时失败：" & theMyPros.myTasksTemp.files & " 返回：" & ex.Message.ToString() & vbCrLf & cmd.CommandText.ToString
-            TextBoxMsg.ForeColor = Color.Red
+            onFormThread(Me, Sub() TextBoxMsg.Text &= vbCrLf & "读写数据库时失败：" & theMyPros.myTasksTemp.files & " 返回：" & ex.Message.ToString() & vbCrLf & cmd.CommandText.ToString)
+            onFormThread(Me, Sub() TextBoxMsg.ForeColor = Color.Red)
         Finally
             cmd.Dispose()
             cnn.Close()
             cnn.Dispose()
         End Try
 
-        TextBoxMsg.Text &= vbCrLf & "耗时 = " & DateAdd("s", DateDiff("s", t_begin, Now()), "0:0:0")
+        onFormThread(Me, Sub() TextBoxMsg.Text &= vbCrLf & "耗时 = " & DateAdd("s", DateDiff("s", t_begin, Now()), "0:0:0"))
 
-        TextBox1.Text = ts.ToString
+        onFormThread(Me, Sub() TextBox1.Text = ts.ToString)
 
     End Sub
 
@@ -540,15 +529,16 @@ Public Class FormTest
 
         t_citys &= theMyPros.getMapsCityName(4, "", "青上路162号附近", "宁乡县司法局青山桥司法所", True) & vbCrLf
 
-        TextBoxMsg.Text = t_citys
+        onFormThread(Me, Sub() TextBoxMsg.Text = t_citys)
 
     End Sub
 
     Public Sub testBaiduCityCode()
-        Dim t_citys As String = TextBox1.Text
+        Dim t_citys As String = ""
+        onFormThread(Me, Sub() t_citys = TextBox1.Text)
 
         If t_citys = "" Then
-            TextBoxMsg.Text = "内容为空"
+            onFormThread(Me, Sub() TextBoxMsg.Text = "内容为空")
             Exit Sub
         End If
 
@@ -586,14 +576,15 @@ Public Class FormTest
 
         t_buff = Regex.Replace(t_buff, "\,+$", "", RegexOptions.IgnoreCase)
 
-        TextBoxMsg.Text = t_buff
+        onFormThread(Me, Sub() TextBoxMsg.Text = t_buff)
     End Sub
 
     Public Sub testAmapCityCode()
-        Dim t_citys As String = TextBox1.Text
+        Dim t_citys As String = ""
+        onFormThread(Me, Sub() t_citys = TextBox1.Text)
 
         If t_citys = "" Then
-            TextBoxMsg.Text = "内容为空"
+            onFormThread(Me, Sub() TextBoxMsg.Text = "内容为空")
             Exit Sub
         End If
 
@@ -623,7 +614,7 @@ Public Class FormTest
         End While
 
         t_buff = Regex.Replace(t_buff, "\,+$", "", RegexOptions.IgnoreCase)
-        TextBoxMsg.Text = t_buff
+        onFormThread(Me, Sub() TextBoxMsg.Text = t_buff)
 
     End Sub
 
@@ -632,14 +623,13 @@ Public Class FormTest
 
         Dim PathNew As String = "E:\Pub\region_156_test.txt"
         If File.Exists(savePath) = False Then
-            TextBoxMsg.Text = "源文件不存在: " & savePath
+            onFormThread(Me, Sub() TextBoxMsg.Text = "源文件不存在: " & savePath)
             Exit Sub
         End If
 
         Dim D_Datetime As DateTime = Now
-        TextBoxMsg.Text = "解密行政区中......"
+        onFormThread(Me, Sub() TextBoxMsg.Text = "解密行政区中......")
 
-        Application.DoEvents()
 
         Try
             Dim fs As New IO.FileStream(savePath, FileMode.Open, FileAccess.Read, FileShare.Read)
@@ -648,8 +638,7 @@ Public Class FormTest
             fs.Close()
             fs.Dispose()
 
-            TextBoxMsg.Text = "解密中......耗时 = " & DateAdd("s", DateDiff("s", D_Datetime, Now()), "0:0:0") & "..."
-            Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "解密中......耗时 = " & DateAdd("s", DateDiff("s", D_Datetime, Now()), "0:0:0") & "...")
             Dim rm As New System.Security.Cryptography.RijndaelManaged
 
 
@@ -663,8 +652,7 @@ Public Class FormTest
             Dim decryptor As ICryptoTransform = rm.CreateDecryptor(KeyMd5, IVMd5)
             Dim originalData As Byte() = decryptor.TransformFinalBlock(myfiles, 0, myfiles.Length)
 
-            TextBoxMsg.Text = "结果读到 MemoryStream......耗时 = " & DateAdd("s", DateDiff("s", D_Datetime, Now()), "0:0:0") & "..."
-            Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "结果读到 MemoryStream......耗时 = " & DateAdd("s", DateDiff("s", D_Datetime, Now()), "0:0:0") & "...")
 
             Dim MS_Files As New MemoryStream(originalData)
             Dim MSW_Files As New StreamWriter(MS_Files)
@@ -673,8 +661,7 @@ Public Class FormTest
             MS_Files.Position = 0
 
 
-            TextBoxMsg.Text = "结果读到 StreamReader......耗时 = " & DateAdd("s", DateDiff("s", D_Datetime, Now()), "0:0:0") & "..."
-            Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "结果读到 StreamReader......耗时 = " & DateAdd("s", DateDiff("s", D_Datetime, Now()), "0:0:0") & "...")
 
             Dim I As Integer = 0
             Dim T_T As String = ""
@@ -695,10 +682,10 @@ Public Class FormTest
             MSW_Files.Dispose()
             MS_Files.Close()
             MS_Files.Dispose()
-            TextBoxMsg.Text = "OK 解密行政区: " & vbCrLf & T_T & vbCrLf & "耗时 = " & DateAdd("s", DateDiff("s", D_Datetime, Now()), "0:0:0") & "..."
+            onFormThread(Me, Sub() TextBoxMsg.Text = "OK 解密行政区: " & vbCrLf & T_T & vbCrLf & "耗时 = " & DateAdd("s", DateDiff("s", D_Datetime, Now()), "0:0:0") & "...")
 
         Catch ex As Exception
-            TextBoxMsg.Text = "解密 写入文件时出错：" & ex.Message.ToString & vbCrLf & "耗时 = " & DateAdd("s", DateDiff("s", D_Datetime, Now()), "0:0:0") & "..."
+            onFormThread(Me, Sub() TextBoxMsg.Text = "解密 写入文件时出错：" & ex.Message.ToString & vbCrLf & "耗时 = " & DateAdd("s", DateDiff("s", D_Datetime, Now()), "0:0:0") & "...")
         End Try
     End Sub
 
@@ -707,13 +694,12 @@ Public Class FormTest
         Dim PathSave As String = "E:\Pub\region_156.dbg"
 
         If File.Exists(PathInit) = False Then
-            TextBoxMsg.Text = "源文件不存在: " & PathInit
+            onFormThread(Me, Sub() TextBoxMsg.Text = "源文件不存在: " & PathInit)
             Exit Sub
         End If
 
-        TextBoxMsg.Text = "加密行政区中......"
+        onFormThread(Me, Sub() TextBoxMsg.Text = "加密行政区中......")
 
-        Application.DoEvents()
 
         Try
 
@@ -738,16 +724,15 @@ Public Class FormTest
             ' same paths: region_156.txt, then region_156.dbg.
             My.Computer.FileSystem.WriteAllBytes(PathSave, originalData, False)
 
-            TextBoxMsg.Text = "OK 加密行政区: " & PathSave
+            onFormThread(Me, Sub() TextBoxMsg.Text = "OK 加密行政区: " & PathSave)
         Catch ex As Exception
             System.GC.Collect()
-            TextBoxMsg.Text = "加密 写入文件时出错：" & ex.Message.ToString
+            onFormThread(Me, Sub() TextBoxMsg.Text = "加密 写入文件时出错：" & ex.Message.ToString)
         End Try
     End Sub
 
     Public Sub expRegions()
-        TextBoxMsg.Text = "连接SQL数据库..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "连接SQL数据库...")
 
         Dim sqlConnection As New SqlConnection
         Dim sql As New SqlCommand
@@ -761,7 +746,7 @@ Public Class FormTest
             '连接失败
             sqlConnection.Dispose()
 
-            TextBoxMsg.Text = "数据连接失败：" & vbCrLf & ex.Message.ToString
+            onFormThread(Me, Sub() TextBoxMsg.Text = "数据连接失败：" & vbCrLf & ex.Message.ToString)
             Exit Sub
         End Try
 
@@ -770,11 +755,10 @@ Public Class FormTest
 
         Dim C_CURROW As String = ""
 
-        TextBoxMsg.Text = "正在统计中..."
-        ToolStripStatusLabel2.Text = 0
-        ToolStripStatusLabel3.Text = 0
+        onFormThread(Me, Sub() TextBoxMsg.Text = "正在统计中...")
+        onFormThread(Me, Sub() ToolStripStatusLabel2.Text = 0)
+        onFormThread(Me, Sub() ToolStripStatusLabel3.Text = 0)
 
-        Application.DoEvents()
 
         ' A failed query or write ends in its message; the reader and the file are closed.
         Dim fileStream As System.IO.StreamWriter = Nothing
@@ -783,13 +767,12 @@ Public Class FormTest
         C_TOTAL = Convert.ToInt32(sql.ExecuteScalar())
         ' When no rows qualify, no file is written, and any earlier export stays in place.
         If C_TOTAL > 0 Then
-            ToolStripProgressBar1.Maximum = C_TOTAL
-            ToolStripProgressBar1.Minimum = 0
-            ToolStripProgressBar1.Step = 1
+            onFormThread(Me, Sub() ToolStripProgressBar1.Maximum = C_TOTAL)
+            onFormThread(Me, Sub() ToolStripProgressBar1.Minimum = 0)
+            onFormThread(Me, Sub() ToolStripProgressBar1.Step = 1)
 
-            ToolStripStatusLabel3.Text = C_TOTAL
-            TextBoxMsg.Text = "正在生成中..."
-            Application.DoEvents()
+            onFormThread(Me, Sub() ToolStripStatusLabel3.Text = C_TOTAL)
+            onFormThread(Me, Sub() TextBoxMsg.Text = "正在生成中...")
 
             ' The header line is always the first line of the export, ahead of the data rows.
             fileStream = New System.IO.StreamWriter("E:\Pub\region_156.txt", False, Encoding.UTF8)
@@ -823,9 +806,8 @@ Public Class FormTest
                 ' The status bar and progress bar refresh only every 1000 rows to limit UI work.
                 ' The final count is written after the loop.
                 If C_NOWCOUNT Mod 1000 = 0 Then
-                    ToolStripStatusLabel2.Text = C_NOWCOUNT
-                    ToolStripProgressBar1.Value = C_NOWCOUNT
-                    Application.DoEvents()
+                    onFormThread(Me, Sub() ToolStripStatusLabel2.Text = C_NOWCOUNT)
+                    onFormThread(Me, Sub() ToolStripProgressBar1.Value = C_NOWCOUNT)
                 End If
             Loop
             reader.Close()
@@ -833,23 +815,23 @@ Public Class FormTest
             fileStream.Close()
             fileStream.Dispose()
 
-            ToolStripStatusLabel2.Text = C_NOWCOUNT
-            TextBoxMsg.Text = "OK 成功生成 = E:\Pub\region_156.txt"
+            onFormThread(Me, Sub() ToolStripStatusLabel2.Text = C_NOWCOUNT)
+            onFormThread(Me, Sub() TextBoxMsg.Text = "OK 成功生成 = E:\Pub\region_156.txt")
 
         Else
-            TextBoxMsg.Text = "没有数据可以生成"
+            onFormThread(Me, Sub() TextBoxMsg.Text = "没有数据可以生成")
         End If
         Catch ex As Exception
             If Not reader Is Nothing Then reader.Close()
             If Not fileStream Is Nothing Then fileStream.Dispose()
-            TextBoxMsg.Text = "导出行政区时出错：" & ex.Message.ToString
+            onFormThread(Me, Sub() TextBoxMsg.Text = "导出行政区时出错：" & ex.Message.ToString)
         End Try
 
         sqlConnection.Close()
         sqlConnection.Dispose()
 
 
-        ToolStripProgressBar1.Value = 0
+        onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
 
 
     End Sub
@@ -1126,8 +1108,7 @@ Public Class FormTest
     ''' selected task returns.
     ''' </summary>
     Public Sub ThreadProcTask()
-        buttonEnable()
-        Application.DoEvents()
+        onFormThread(Me, Sub() buttonEnable())
 
         ' x_id is read once here. A click during a run replaces it for the next run only.
         Select Case x_id
@@ -1149,10 +1130,10 @@ Public Class FormTest
             Case 101
                 testTaskZoom() '计算Zoom值
             Case Else
-                TextBoxMsg.Text = "没有指定线程任务ID"
+                onFormThread(Me, Sub() TextBoxMsg.Text = "没有指定线程任务ID")
         End Select
 
-        buttonEnable(True)
+        onFormThread(Me, Sub() buttonEnable(True))
 
         System.GC.Collect()
 

@@ -19,6 +19,14 @@ Public Class XCommons
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Runs a step that touches a form's controls on the form's own thread and waits for it; a
+    ''' worker thread hands it over, the form's thread (or a form with no window yet) runs it at once.
+    ''' </summary>
+    Public Shared Sub onFormThread(ByVal f As Control, ByVal a As MethodInvoker)
+        If f.InvokeRequired Then f.Invoke(a) Else a()
+    End Sub
+
     Public Shared Function getComboboxN(t_v As String) As Integer
         If t_v = "" Then Return -1
         ' Takes one or two leading digits followed by whitespace: "12 Foo" gives 12, while "123

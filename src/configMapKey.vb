@@ -58,9 +58,12 @@ Public Class configMapKey
     End Sub
 
     Public Sub saveTheDatas()
-        Dim strA As String = TextBoxB.Text
-        Dim strPathToConnect As String = TextBoxA.Text
-        Dim strQ As String = TextBoxQ.Text
+        Dim strA As String = "", strPathToConnect As String = "", strQ As String = ""
+        onFormThread(Me, Sub()
+                             strA = TextBoxB.Text
+                             strPathToConnect = TextBoxA.Text
+                             strQ = TextBoxQ.Text
+                         End Sub)
         Dim HtmlText As String = ""
 
         If strA <> "" Then strA = Trim(strA)
@@ -132,8 +135,7 @@ Public Class configMapKey
             End If
         End If
 
-        LabelMsg.Text = "保存中..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() LabelMsg.Text = "保存中...")
         Try
             ' False overwrites the file. Each line has the form [name=key].
             Dim fs As New StreamWriter(theMyPros.myFilePaths.MapsApiKey, False, System.Text.Encoding.UTF8)
@@ -145,9 +147,8 @@ Public Class configMapKey
             theMyPros.myMapsAPIs.baidu = strA : theMyPros.myMapsAPIs.amap = strPathToConnect : theMyPros.myMapsAPIs.qq = strQ
             ' Cleared before closeTheForms so closing does not ask about unsaved changes.
             b_save = False
-            LabelMsg.Text = "保存 OK"
+            onFormThread(Me, Sub() LabelMsg.Text = "保存 OK")
             theMyPros.initMapsAPIKey()
-            Application.DoEvents()
             Me.BeginInvoke(New InvokeDelegate(AddressOf closeTheForms))
         Catch ex As Exception
             MsgBox("保存在本地失败！" + ControlChars.CrLf + ex.Message.ToString, MsgBoxStyle.Exclamation, "警告")
@@ -158,9 +159,9 @@ Public Class configMapKey
     ''' An early Exit Sub in saveTheDatas still returns here, so the controls are always re-enabled.
     ''' </summary>
     Public Sub ThreadProcTask()
-        buttonEnable(False)
+        onFormThread(Me, Sub() buttonEnable(False))
         saveTheDatas()
-        buttonEnable(True)
+        onFormThread(Me, Sub() buttonEnable(True))
     End Sub
 
     Public Sub testTheSaves()

@@ -40,11 +40,10 @@ Public Class exportDatas
     Dim t_where As String = "", t_fn() As String, t_fi() As Integer
 
     Public Sub expToSQLite()
-        TextBoxMsg.Text = "暂时不支持此方式"
+        onFormThread(Me, Sub() TextBoxMsg.Text = "暂时不支持此方式")
     End Sub
     Public Sub expToAccess()
-        TextBoxMsg.Text = "创建文件中..." & a_f & "..."
-        Windows.Forms.Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "创建文件中..." & a_f & "...")
 
         '记录开始时间
         Dim b_e As Boolean = False
@@ -70,13 +69,13 @@ Public Class exportDatas
             ' A blank template is copied and then filled. The connection below opens that copy
             ' through a_f, which is built from the same folder and name.
             If System.IO.File.Exists(t_p) = False Then
-                TextBoxMsg.Text = "空模板文件不存在，请重新下载完整的软件：" & t_p
+                onFormThread(Me, Sub() TextBoxMsg.Text = "空模板文件不存在，请重新下载完整的软件：" & t_p)
                 Exit Sub
             End If
             My.Computer.FileSystem.CopyFile(t_p, TextBoxPaths.Text & "\" & TextBoxN.Text & ".accdb", True) '
 
         Catch ex As Exception
-            TextBoxMsg.Text = "创建 *.accdb 文件时出错：" & ex.Message.ToString()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "创建 *.accdb 文件时出错：" & ex.Message.ToString())
 
             Exit Sub
         End Try
@@ -88,13 +87,12 @@ Public Class exportDatas
         i_count_sync2geo_row = 0
 
 
-        ToolStripStatusLabel2.Text = 0
-        ToolStripStatusLabel3.Text = t_n
-        ToolStripProgressBar1.Maximum = t_n
-        ToolStripProgressBar1.Minimum = 0
-        ToolStripProgressBar1.Step = 1
-        TextBoxMsg.Text = "连接文件中..." & a_f & "..."
-        Windows.Forms.Application.DoEvents()
+        onFormThread(Me, Sub() ToolStripStatusLabel2.Text = 0)
+        onFormThread(Me, Sub() ToolStripStatusLabel3.Text = t_n)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Maximum = t_n)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Minimum = 0)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Step = 1)
+        onFormThread(Me, Sub() TextBoxMsg.Text = "连接文件中..." & a_f & "...")
 
         '创建表
         sql = ""
@@ -169,17 +167,15 @@ Public Class exportDatas
             db_cmd.Dispose()
             db_ole.Close()
             db_ole.Dispose()
-            TextBoxMsg.Text = "创建文件时出错：" + a_f & vbNewLine & ex.Message.ToString()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "创建文件时出错：" + a_f & vbNewLine & ex.Message.ToString())
             Exit Sub
 
         End Try
-        TextBoxMsg.Text = "创建表中..." & a_f & "..."
-        Windows.Forms.Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "创建表中..." & a_f & "...")
         Try
             db_cmd.CommandText = "CREATE TABLE [OK] (" & sql & ")"
             db_cmd.ExecuteNonQuery()
-            TextBoxMsg.Text = "正在写入中..." & a_f & "..."
-            Windows.Forms.Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "正在写入中..." & a_f & "...")
             For i = 0 To (i_count_row - 1)
 
                 ' OLE DB binds "?" markers by position, so the nine AddWithValue calls must run in
@@ -208,22 +204,21 @@ Public Class exportDatas
                 ' Progress and the stop flag are only checked every 1000 rows. A stop pressed at
                 ' row 1500 takes effect at row 2000.
                 If i_count_sync2geo_row Mod 1000 = 0 Then
-                    ToolStripStatusLabel2.Text = i_count_sync2geo_row
-                    ToolStripProgressBar1.Value = i_count_sync2geo_row
-                    Windows.Forms.Application.DoEvents()
+                    onFormThread(Me, Sub() ToolStripStatusLabel2.Text = i_count_sync2geo_row)
+                    onFormThread(Me, Sub() ToolStripProgressBar1.Value = i_count_sync2geo_row)
                     If b_stop Then Exit For
                 End If
 
             Next i
-            ToolStripStatusLabel2.Text = i_count_sync2geo_row
+            onFormThread(Me, Sub() ToolStripStatusLabel2.Text = i_count_sync2geo_row)
         Catch ex As Exception
-            TextBoxMsg.Text = "写入文件时出错：" + a_f & vbNewLine & ex.Message.ToString() & vbNewLine & db_cmd.CommandText
+            onFormThread(Me, Sub() TextBoxMsg.Text = "写入文件时出错：" + a_f & vbNewLine & ex.Message.ToString() & vbNewLine & db_cmd.CommandText)
             b_errrrr = True
         Finally
             db_cmd.Dispose()
             db_ole.Close()
             db_ole.Dispose()
-            ToolStripProgressBar1.Value = 0
+            onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
         End Try
 
         ' A stopped export deletes the part-written file. The message is only replaced if the file
@@ -231,16 +226,16 @@ Public Class exportDatas
         If b_stop Then
             If System.IO.File.Exists(a_f) Then
                 System.IO.File.Delete(a_f)
-                TextBoxMsg.Text = "任务已停止。临时文件已删除。"
+                onFormThread(Me, Sub() TextBoxMsg.Text = "任务已停止。临时文件已删除。")
             End If
         Else
             If b_errrrr = False Then
-                TextBoxMsg.Text = "导出成功 = " & a_f & vbNewLine & "保存行数 = " & i_count_sync2geo_row
+                onFormThread(Me, Sub() TextBoxMsg.Text = "导出成功 = " & a_f & vbNewLine & "保存行数 = " & i_count_sync2geo_row)
             End If
         End If
         ' The elapsed seconds are added to midnight so the total prints as a time of day. For
         ' example, 75 seconds shows as 00:01:15.
-        TextBoxMsg.Text &= vbNewLine & "耗时 = " & DateAdd("s", DateDiff("s", t_s, Now(), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1), "0:0:0")
+        onFormThread(Me, Sub() TextBoxMsg.Text &= vbNewLine & "耗时 = " & DateAdd("s", DateDiff("s", t_s, Now(), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1), "0:0:0"))
 
     End Sub
     Public Sub expToKML()
@@ -254,7 +249,7 @@ Public Class exportDatas
         ' KML is only written when WGS84 is among the exported systems. The form also disables
         ' that radio button otherwise.
         If theMyPros.myTasks.ExportLatLng(0) <> 0 Then
-            TextBoxMsg.Text = "只有输出了 WGS84坐标 而且坐标不能为0时才能导出。"
+            onFormThread(Me, Sub() TextBoxMsg.Text = "只有输出了 WGS84坐标 而且坐标不能为0时才能导出。")
             Exit Sub
         End If
         '记录开始时间
@@ -262,13 +257,12 @@ Public Class exportDatas
         i_count_row = d_lat.GetLength(0)
         i_count_sync2geo_row = 0
 
-        TextBoxMsg.Text = "写入文件中..." & a_f & "..."
-        ToolStripStatusLabel2.Text = 0
-        ToolStripStatusLabel3.Text = i_count_row
-        ToolStripProgressBar1.Maximum = i_count_row
-        ToolStripProgressBar1.Minimum = 0
-        ToolStripProgressBar1.Step = 1
-        Windows.Forms.Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "写入文件中..." & a_f & "...")
+        onFormThread(Me, Sub() ToolStripStatusLabel2.Text = 0)
+        onFormThread(Me, Sub() ToolStripStatusLabel3.Text = i_count_row)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Maximum = i_count_row)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Minimum = 0)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Step = 1)
 
         s_write = ""
         Try
@@ -308,9 +302,8 @@ Public Class exportDatas
                 '
                 i_count_sync2geo_row = i_count_sync2geo_row + 1
                 If i_count_sync2geo_row Mod 1000 = 0 Then
-                    ToolStripStatusLabel2.Text = i_count_sync2geo_row
-                    ToolStripProgressBar1.Value = i_count_sync2geo_row
-                    Windows.Forms.Application.DoEvents()
+                    onFormThread(Me, Sub() ToolStripStatusLabel2.Text = i_count_sync2geo_row)
+                    onFormThread(Me, Sub() ToolStripProgressBar1.Value = i_count_sync2geo_row)
                     If b_stop Then Exit For
                 End If
 
@@ -319,26 +312,26 @@ Public Class exportDatas
             mysr2.WriteLine("</kml>")
             mysr2.Close()
             mysr2.Dispose()
-            ToolStripStatusLabel2.Text = i_count_sync2geo_row
+            onFormThread(Me, Sub() ToolStripStatusLabel2.Text = i_count_sync2geo_row)
 
         Catch ex As Exception
 
-            TextBoxMsg.Text = "写入文件时出错：" + a_f & vbNewLine & ex.Message.ToString()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "写入文件时出错：" + a_f & vbNewLine & ex.Message.ToString())
             b_e = True
         End Try
 
         If b_stop Then
             If System.IO.File.Exists(a_f) Then
                 System.IO.File.Delete(a_f)
-                TextBoxMsg.Text = "任务已停止。临时文件已删除。"
+                onFormThread(Me, Sub() TextBoxMsg.Text = "任务已停止。临时文件已删除。")
             End If
         Else
             If b_e = False Then
-                TextBoxMsg.Text = "导出成功 = " & a_f & vbNewLine & "保存行数 = " & i_count_sync2geo_row
+                onFormThread(Me, Sub() TextBoxMsg.Text = "导出成功 = " & a_f & vbNewLine & "保存行数 = " & i_count_sync2geo_row)
             End If
         End If
-        TextBoxMsg.Text &= vbNewLine & "耗时 = " & DateAdd("s", DateDiff("s", t_s, Now(), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1), "0:0:0")
-        ToolStripProgressBar1.Value = 0
+        onFormThread(Me, Sub() TextBoxMsg.Text &= vbNewLine & "耗时 = " & DateAdd("s", DateDiff("s", t_s, Now(), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1), "0:0:0"))
+        onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
     End Sub
     Public Sub expToTxt()
         '记录开始时间
@@ -354,13 +347,12 @@ Public Class exportDatas
         i_count_row = d_lat.GetLength(0)
         i_count_sync2geo_row = 0
 
-        TextBoxMsg.Text = "写入文件中..." & a_f & "..."
-        ToolStripStatusLabel2.Text = 0
-        ToolStripStatusLabel3.Text = i_count_row
-        ToolStripProgressBar1.Maximum = i_count_row
-        ToolStripProgressBar1.Minimum = 0
-        ToolStripProgressBar1.Step = 1
-        Windows.Forms.Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "写入文件中..." & a_f & "...")
+        onFormThread(Me, Sub() ToolStripStatusLabel2.Text = 0)
+        onFormThread(Me, Sub() ToolStripStatusLabel3.Text = i_count_row)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Maximum = i_count_row)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Minimum = 0)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Step = 1)
 
         s_write = ""
         s_line = ""
@@ -415,35 +407,34 @@ Public Class exportDatas
                 '
                 i_count_sync2geo_row = i_count_sync2geo_row + 1
                 If i_count_sync2geo_row Mod 1000 = 0 Then
-                    ToolStripStatusLabel2.Text = i_count_sync2geo_row
-                    ToolStripProgressBar1.Value = i_count_sync2geo_row
-                    Windows.Forms.Application.DoEvents()
+                    onFormThread(Me, Sub() ToolStripStatusLabel2.Text = i_count_sync2geo_row)
+                    onFormThread(Me, Sub() ToolStripProgressBar1.Value = i_count_sync2geo_row)
                     If b_stop Then Exit For
                 End If
 
             Next i
             mysr2.Close()
             mysr2.Dispose()
-            ToolStripStatusLabel2.Text = i_count_sync2geo_row
+            onFormThread(Me, Sub() ToolStripStatusLabel2.Text = i_count_sync2geo_row)
 
         Catch ex As Exception
 
-            TextBoxMsg.Text = "写入文件时出错：" + a_f & vbNewLine & ex.Message.ToString()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "写入文件时出错：" + a_f & vbNewLine & ex.Message.ToString())
             b_e = True
         End Try
 
         If b_stop Then
             If System.IO.File.Exists(a_f) Then
                 System.IO.File.Delete(a_f)
-                TextBoxMsg.Text = "任务已停止。临时文件已删除。"
+                onFormThread(Me, Sub() TextBoxMsg.Text = "任务已停止。临时文件已删除。")
             End If
         Else
             If b_e = False Then
-                TextBoxMsg.Text = "导出成功 = " & a_f & vbNewLine & "保存行数 = " & i_count_sync2geo_row
+                onFormThread(Me, Sub() TextBoxMsg.Text = "导出成功 = " & a_f & vbNewLine & "保存行数 = " & i_count_sync2geo_row)
             End If
         End If
-        TextBoxMsg.Text &= vbNewLine & "耗时 = " & DateAdd("s", DateDiff("s", t_s, Now(), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1), "0:0:0")
-        ToolStripProgressBar1.Value = 0
+        onFormThread(Me, Sub() TextBoxMsg.Text &= vbNewLine & "耗时 = " & DateAdd("s", DateDiff("s", t_s, Now(), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1), "0:0:0"))
+        onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
     End Sub
 
     Public Sub expToExcel()
@@ -457,14 +448,13 @@ Public Class exportDatas
         i_count_row = d_lat.GetLength(0)
         i_count_sync2geo_row = 0
 
-        TextBoxMsg.Text = "创建文件中..." & a_f & "..."
-        ToolStripStatusLabel2.Text = 0
-        ToolStripStatusLabel3.Text = i_count_row
-        ToolStripProgressBar1.Maximum = i_count_row
-        ToolStripProgressBar1.Minimum = 0
-        ToolStripProgressBar1.Step = 1
+        onFormThread(Me, Sub() TextBoxMsg.Text = "创建文件中..." & a_f & "...")
+        onFormThread(Me, Sub() ToolStripStatusLabel2.Text = 0)
+        onFormThread(Me, Sub() ToolStripStatusLabel3.Text = i_count_row)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Maximum = i_count_row)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Minimum = 0)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Step = 1)
 
-        Windows.Forms.Application.DoEvents()
 
         Dim t_w As String
         Dim t_f As String
@@ -536,16 +526,14 @@ Public Class exportDatas
             db_cmd.Dispose()
             db_ole.Close()
             db_ole.Dispose()
-            TextBoxMsg.Text = "创建文件时出错：" + a_f & vbNewLine & ex.Message.ToString()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "创建文件时出错：" + a_f & vbNewLine & ex.Message.ToString())
             Exit Sub
         End Try
-        TextBoxMsg.Text = "创建表中..." & a_f & "..."
-        Windows.Forms.Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "创建表中..." & a_f & "...")
         Try
             db_cmd.CommandText = "CREATE TABLE [OK] (" & t_f & ")"
             db_cmd.ExecuteNonQuery()
-            TextBoxMsg.Text = "正在写入中..." & a_f & "..."
-            Windows.Forms.Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "正在写入中..." & a_f & "...")
             For i = 0 To (i_count_row - 1)
 
                 ' Text "0" is cleared to empty in the cache itself. That is harmless only because
@@ -573,35 +561,34 @@ Public Class exportDatas
                 '
                 i_count_sync2geo_row = i_count_sync2geo_row + 1
                 If i_count_sync2geo_row Mod 1000 = 0 Then
-                    ToolStripStatusLabel2.Text = i_count_sync2geo_row
-                    ToolStripProgressBar1.Value = i_count_sync2geo_row
-                    Windows.Forms.Application.DoEvents()
+                    onFormThread(Me, Sub() ToolStripStatusLabel2.Text = i_count_sync2geo_row)
+                    onFormThread(Me, Sub() ToolStripProgressBar1.Value = i_count_sync2geo_row)
                     If b_stop Then Exit For
                 End If
 
             Next i
-            ToolStripStatusLabel2.Text = i_count_sync2geo_row
+            onFormThread(Me, Sub() ToolStripStatusLabel2.Text = i_count_sync2geo_row)
         Catch ex As Exception
-            TextBoxMsg.Text = "写入文件时出错：" + a_f & vbNewLine & ex.Message.ToString() & vbNewLine & db_cmd.CommandText
+            onFormThread(Me, Sub() TextBoxMsg.Text = "写入文件时出错：" + a_f & vbNewLine & ex.Message.ToString() & vbNewLine & db_cmd.CommandText)
             b_errrrr = True
         Finally
             db_cmd.Dispose()
             db_ole.Close()
             db_ole.Dispose()
-            ToolStripProgressBar1.Value = 0
+            onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
         End Try
 
         If b_stop Then
             If System.IO.File.Exists(a_f) Then
                 System.IO.File.Delete(a_f)
-                TextBoxMsg.Text = "任务已停止。临时文件已删除。"
+                onFormThread(Me, Sub() TextBoxMsg.Text = "任务已停止。临时文件已删除。")
             End If
         Else
             If b_errrrr = False Then
-                TextBoxMsg.Text = "导出成功 = " & a_f & vbNewLine & "保存行数 = " & i_count_sync2geo_row
+                onFormThread(Me, Sub() TextBoxMsg.Text = "导出成功 = " & a_f & vbNewLine & "保存行数 = " & i_count_sync2geo_row)
             End If
         End If
-        TextBoxMsg.Text &= vbNewLine & "耗时 = " & DateAdd("s", DateDiff("s", t_s, Now(), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1), "0:0:0")
+        onFormThread(Me, Sub() TextBoxMsg.Text &= vbNewLine & "耗时 = " & DateAdd("s", DateDiff("s", t_s, Now(), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1), "0:0:0"))
     End Sub
     Public Sub expToCaches()
 
@@ -624,7 +611,7 @@ Public Class exportDatas
             db_cmd.Dispose()
             db_conn.Close()
             db_conn.Dispose()
-            TextBoxMsg.Text = "连接任务文件时失败：" & theMyPros.myTasks.files & vbNewLine & ex.Message.ToString()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "连接任务文件时失败：" & theMyPros.myTasks.files & vbNewLine & ex.Message.ToString())
             Exit Sub
         End Try
         '计算数据个数
@@ -633,19 +620,17 @@ Public Class exportDatas
         ' and that ends the export below.
         i_count_sync2geo_row = -1
         Try
-            TextBoxMsg.Text = "统计任务总数中..."
-            Windows.Forms.Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "统计任务总数中...")
             db_cmd.CommandText = "select count(*) from [tasks]" & t_where '
             i_count_row = Convert.ToInt32(db_cmd.ExecuteScalar())
             If i_count_row > 0 Then
-                TextBoxMsg.Text = "读取数据到缓存中..."
-                ToolStripStatusLabel1.Text = "处理中......"
-                ToolStripStatusLabel2.Text = 0
-                ToolStripStatusLabel3.Text = i_count_row
-                ToolStripProgressBar1.Maximum = i_count_row
-                ToolStripProgressBar1.Minimum = 0
-                ToolStripProgressBar1.Step = 1
-                Windows.Forms.Application.DoEvents()
+                onFormThread(Me, Sub() TextBoxMsg.Text = "读取数据到缓存中...")
+                onFormThread(Me, Sub() ToolStripStatusLabel1.Text = "处理中......")
+                onFormThread(Me, Sub() ToolStripStatusLabel2.Text = 0)
+                onFormThread(Me, Sub() ToolStripStatusLabel3.Text = i_count_row)
+                onFormThread(Me, Sub() ToolStripProgressBar1.Maximum = i_count_row)
+                onFormThread(Me, Sub() ToolStripProgressBar1.Minimum = 0)
+                onFormThread(Me, Sub() ToolStripProgressBar1.Step = 1)
 
                 db_cmd.CommandText = "select " & t_field & " from [tasks]" & t_where '
                 db_data = db_cmd.ExecuteReader()
@@ -697,9 +682,8 @@ Public Class exportDatas
 
                         i_count_sync2geo_row = i_count_sync2geo_row + 1
                         If i_count_sync2geo_row Mod 1000 = 0 Then
-                            ToolStripStatusLabel2.Text = i_count_sync2geo_row
-                            ToolStripProgressBar1.Value = i_count_sync2geo_row
-                            Windows.Forms.Application.DoEvents()
+                            onFormThread(Me, Sub() ToolStripStatusLabel2.Text = i_count_sync2geo_row)
+                            onFormThread(Me, Sub() ToolStripProgressBar1.Value = i_count_sync2geo_row)
 
                             If b_stop Then
                                 Exit While
@@ -708,9 +692,8 @@ Public Class exportDatas
                     End While
                 End If
                 db_data.Close()
-                ToolStripStatusLabel2.Text = i_count_sync2geo_row
-                ToolStripProgressBar1.Value = 0
-                Windows.Forms.Application.DoEvents()
+                onFormThread(Me, Sub() ToolStripStatusLabel2.Text = i_count_sync2geo_row)
+                onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
             End If
             db_cmd.Dispose()
 
@@ -721,21 +704,21 @@ Public Class exportDatas
             db_cmd.Dispose()
             db_conn.Close()
             db_conn.Dispose()
-            ToolStripProgressBar1.Value = 0
-            TextBoxMsg.Text = "读取数据时出错：" & theMyPros.myTasks.files & vbNewLine & ex.Message.ToString()
+            onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
+            onFormThread(Me, Sub() TextBoxMsg.Text = "读取数据时出错：" & theMyPros.myTasks.files & vbNewLine & ex.Message.ToString())
             Exit Sub
         End Try
 
 
         If i_count_sync2geo_row < 0 Then
-            TextBoxMsg.Text = "任务文件为空，没有可以导出的数据。"
+            onFormThread(Me, Sub() TextBoxMsg.Text = "任务文件为空，没有可以导出的数据。")
             If x_id = 22 Then
-                TextBoxMsg.Text &= vbNewLine & "当导出KML时，LAT/LNG 为0的不会被导出。请确保已经执行了转换坐标。"
+                onFormThread(Me, Sub() TextBoxMsg.Text &= vbNewLine & "当导出KML时，LAT/LNG 为0的不会被导出。请确保已经执行了转换坐标。")
             End If
             Exit Sub
         End If
         If b_stop Then
-            TextBoxMsg.Text = "任务已停止"
+            onFormThread(Me, Sub() TextBoxMsg.Text = "任务已停止")
             Exit Sub
         End If
         Select Case x_id
@@ -755,7 +738,7 @@ Public Class exportDatas
                 expToSQLite()
                 Exit Sub
             Case Else
-                TextBoxMsg.Text = "没有指定线程任务ID"
+                onFormThread(Me, Sub() TextBoxMsg.Text = "没有指定线程任务ID")
                 Exit Sub
         End Select
 
@@ -821,10 +804,9 @@ Public Class exportDatas
 
 
     Public Sub initTheForms()
-        ToolStripDropDownButton1.Enabled = False
+        onFormThread(Me, Sub() ToolStripDropDownButton1.Enabled = False)
 
-        TextBoxMsg.Text = "连接任务文件中..."
-        Windows.Forms.Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "连接任务文件中...")
 
         ' This local list hides the class field t_field. It holds only the preview columns: the
         ' chosen coordinate pairs, and no Zoom.
@@ -862,22 +844,20 @@ Public Class exportDatas
             db_cmd.Dispose()
             db_conn.Close()
             db_conn.Dispose()
-            TextBoxMsg.Text = "连接任务文件时失败：" & theMyPros.myTasks.files & vbNewLine & ex.Message.ToString()
-            TextBoxMsg.ForeColor = Color.Red
+            onFormThread(Me, Sub() TextBoxMsg.Text = "连接任务文件时失败：" & theMyPros.myTasks.files & vbNewLine & ex.Message.ToString())
+            onFormThread(Me, Sub() TextBoxMsg.ForeColor = Color.Red)
             Exit Sub
         End Try
 
         '读取并显示数据
-        TextBoxMsg.Text = "连接配置中..."
-        Windows.Forms.Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "连接配置中...")
 
         i_count_row = 0
         i_count_sync2geo_row = 0
         i_data_row = 0
 
         Try
-            TextBoxMsg.Text = "统计任务总数中..."
-            Windows.Forms.Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "统计任务总数中...")
             db_cmd.CommandText = "select count(*) from [tasks]" '
             i_count_row = Convert.ToInt32(db_cmd.ExecuteScalar())
 
@@ -885,8 +865,7 @@ Public Class exportDatas
             i_count_sync2geo_row = Convert.ToInt32(db_cmd.ExecuteScalar())
 
             If i_count_row > 0 Then
-                TextBoxMsg.Text = "读取前 10,000 条..."
-                Windows.Forms.Application.DoEvents()
+                onFormThread(Me, Sub() TextBoxMsg.Text = "读取前 10,000 条...")
 
                 db_cmd.CommandText = "select " & t_field & " from [tasks] order by [ID] limit 0,10000" '字段必须个数一致
                 db_data = db_cmd.ExecuteReader()
@@ -911,27 +890,25 @@ Public Class exportDatas
                     End While
                 End If
                 db_data.Close()
-                LabelCounts.Text = "总行数 = " & i_count_row & ", 未解析 = " & i_count_sync2geo_row & ", 以上预览 = " & (t_d.GetLength(0) - 1)
-                TextBoxMsg.Text = "显示预览数据中...请稍候..."
-                Windows.Forms.Application.DoEvents()
+                onFormThread(Me, Sub() LabelCounts.Text = "总行数 = " & i_count_row & ", 未解析 = " & i_count_sync2geo_row & ", 以上预览 = " & (t_d.GetLength(0) - 1))
+                onFormThread(Me, Sub() TextBoxMsg.Text = "显示预览数据中...请稍候...")
 
                 ' The grid is filled on the UI thread through BeginInvoke. This method itself runs
                 ' on the worker thread.
                 Me.BeginInvoke(New InvokeDelegate(AddressOf showTheDataView))
             Else
-                TextBoxMsg.Text = "空白任务, 设置任务选项后，可在地图上搜索或地图上点击人工创建数据。"
+                onFormThread(Me, Sub() TextBoxMsg.Text = "空白任务, 设置任务选项后，可在地图上搜索或地图上点击人工创建数据。")
             End If
         Catch ex As Exception
-            ButtonToFiles.Enabled = False
-            TextBoxMsg.Text = "读取数据时出错：" & ex.Message.ToString()
+            onFormThread(Me, Sub() ButtonToFiles.Enabled = False)
+            onFormThread(Me, Sub() TextBoxMsg.Text = "读取数据时出错：" & ex.Message.ToString())
         Finally
             db_conn.Close()
             db_conn.Dispose()
         End Try
     End Sub
     Public Sub ThreadProcTask()
-        buttonEnable(False)
-        Windows.Forms.Application.DoEvents()
+        onFormThread(Me, Sub() buttonEnable(False))
         Select Case x_id
             Case 10
                 initTheForms()
@@ -951,10 +928,10 @@ Public Class exportDatas
             Case 30
 
             Case Else
-                TextBoxMsg.Text = "没有指定线程任务ID"
+                onFormThread(Me, Sub() TextBoxMsg.Text = "没有指定线程任务ID")
         End Select
         clearTheTrash()
-        buttonEnable(True)
+        onFormThread(Me, Sub() buttonEnable(True))
         GC.Collect()
     End Sub
 

@@ -35,13 +35,13 @@ Partial Public Class importExcel
 
         If Me.RadioButton2.Checked Then
             If XCommons.isTest("\.xlsx$", Me.TextBoxFiles.Text, False) Then
-                Me.TextBoxMsg.Text = "xlsx 只能用 Microsoft.ACE.OLEDB.12.0 连接。"
+                onFormThread(Me, Sub() Me.TextBoxMsg.Text = "xlsx 只能用 Microsoft.ACE.OLEDB.12.0 连接。")
                 Return
             End If
             ' Indexes 4 to 6 are 12.0, 14.0 and 15.0 in the designer's version list. This check and the
             ' .xlsx check run only when the Jet option is chosen.
             If Me.ComboBox1.SelectedIndex > 3 Then
-                Me.TextBoxMsg.Text = "Microsoft.Jet.OLEDB.4.0 只能选择：8.0、9.0、10.0、11.0 (xls格式)"
+                onFormThread(Me, Sub() Me.TextBoxMsg.Text = "Microsoft.Jet.OLEDB.4.0 只能选择：8.0、9.0、10.0、11.0 (xls格式)")
                 Return
             End If
 
@@ -56,14 +56,13 @@ Partial Public Class importExcel
             t_s = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Me.TextBoxFiles.Text & ";Extended Properties='Excel " & Me.ComboBox1.Text & "; HDR=NO; IMEX=1;'"
         End If
 
-        Me.ToolStripStatusLabel2.Text = 0
-        Me.ToolStripStatusLabel3.Text = 0
-        Me.ToolStripProgressBar1.Maximum = 0
-        Me.ToolStripProgressBar1.Minimum = 0
-        Me.ToolStripProgressBar1.Step = 1
+        onFormThread(Me, Sub() Me.ToolStripStatusLabel2.Text = 0)
+        onFormThread(Me, Sub() Me.ToolStripStatusLabel3.Text = 0)
+        onFormThread(Me, Sub() Me.ToolStripProgressBar1.Maximum = 0)
+        onFormThread(Me, Sub() Me.ToolStripProgressBar1.Minimum = 0)
+        onFormThread(Me, Sub() Me.ToolStripProgressBar1.Step = 1)
 
-        Me.TextBoxMsg.Text = "正在连接 Excel 文件..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() Me.TextBoxMsg.Text = "正在连接 Excel 文件...")
 
         Dim t_value(,) As String = New String(0, 0) {}
         Dim t_connect As New OleDbConnection()
@@ -79,7 +78,7 @@ Partial Public Class importExcel
             t_command.Connection = t_connect
         Catch ex As Exception
             t_connect.Dispose()
-            Me.TextBoxMsg.Text = "【错误】连接 Excel 文件时失败：" & vbCrLf & ex.Message.ToString() & t_s
+            onFormThread(Me, Sub() Me.TextBoxMsg.Text = "【错误】连接 Excel 文件时失败：" & vbCrLf & ex.Message.ToString() & t_s)
             Exit Sub
         End Try
 
@@ -97,11 +96,10 @@ Partial Public Class importExcel
             ' With HDR=NO this count includes a header row if the sheet has one.
             t_rows = Convert.ToInt32(t_command.ExecuteScalar())
             If t_rows > 0 Then
-                Me.ToolStripStatusLabel3.Text = t_rows
-                Me.ToolStripProgressBar1.Maximum = t_rows
+                onFormThread(Me, Sub() Me.ToolStripStatusLabel3.Text = t_rows)
+                onFormThread(Me, Sub() Me.ToolStripProgressBar1.Maximum = t_rows)
 
-                Me.TextBoxMsg.Text = "正在读取数据到缓存..."
-                Application.DoEvents()
+                onFormThread(Me, Sub() Me.TextBoxMsg.Text = "正在读取数据到缓存...")
 
                 ' 读取数据到缓存
                 t_command.CommandText = "select * from [" & t_line & "]"
@@ -126,9 +124,8 @@ Partial Public Class importExcel
                         ' Updating the status only every 1000 rows keeps UI work small: 25,000
                         ' rows give 25 updates.
                         If t_loops Mod 1000 = 0 Then
-                            Me.ToolStripStatusLabel2.Text = t_loops
-                            Me.ToolStripProgressBar1.Value = t_loops
-                            Application.DoEvents()
+                            onFormThread(Me, Sub() Me.ToolStripStatusLabel2.Text = t_loops)
+                            onFormThread(Me, Sub() Me.ToolStripProgressBar1.Value = t_loops)
                         End If
                     End While
                     t_bc = True
@@ -136,23 +133,22 @@ Partial Public Class importExcel
                 t_reader.Close()
                 t_command.Dispose()
 
-                Me.ToolStripStatusLabel2.Text = t_loops
-                Me.ToolStripProgressBar1.Value = 0
-                Application.DoEvents()
+                onFormThread(Me, Sub() Me.ToolStripStatusLabel2.Text = t_loops)
+                onFormThread(Me, Sub() Me.ToolStripProgressBar1.Value = 0)
 
             Else
-                Me.TextBoxMsg.Text = "工作表[" & t_line & "]：不能空行或少于5行。"
+                onFormThread(Me, Sub() Me.TextBoxMsg.Text = "工作表[" & t_line & "]：不能空行或少于5行。")
             End If
         Catch ex As Exception
             t_bc = False
-            Me.TextBoxMsg.Text = "读取数据到缓存时出错：" & ex.Message.ToString
+            onFormThread(Me, Sub() Me.TextBoxMsg.Text = "读取数据到缓存时出错：" & ex.Message.ToString)
         Finally
             t_connect.Close()
             t_connect.Dispose()
         End Try
 
         If b_stop Then
-            Me.TextBoxMsg.Text = "任务已被你中止"
+            onFormThread(Me, Sub() Me.TextBoxMsg.Text = "任务已被你中止")
             Exit Sub
         End If
         If Not t_bc Then Exit Sub
@@ -168,11 +164,10 @@ Partial Public Class importExcel
         ' 创建临时文件
         t_temp = My.Computer.FileSystem.SpecialDirectories.Temp & "\" & t_temp
 
-        Me.ToolStripStatusLabel2.Text = 0
-        Me.ToolStripStatusLabel3.Text = t_value.GetLength(0)
-        Me.ToolStripProgressBar1.Maximum = t_value.GetLength(0) ' 起始行是0
-        Me.TextBoxMsg.Text = "正在写入数据到临时文件..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() Me.ToolStripStatusLabel2.Text = 0)
+        onFormThread(Me, Sub() Me.ToolStripStatusLabel3.Text = t_value.GetLength(0))
+        onFormThread(Me, Sub() Me.ToolStripProgressBar1.Maximum = t_value.GetLength(0)) ' 起始行是0
+        onFormThread(Me, Sub() Me.TextBoxMsg.Text = "正在写入数据到临时文件...")
 
         t_loops = 0
 
@@ -194,9 +189,8 @@ Partial Public Class importExcel
                 sr.WriteLine(t_message)
                 t_loops += 1
                 If t_loops Mod 1000 = 0 Then
-                    Me.ToolStripStatusLabel2.Text = t_loops
-                    Me.ToolStripProgressBar1.Value = t_loops
-                    Application.DoEvents()
+                    onFormThread(Me, Sub() Me.ToolStripStatusLabel2.Text = t_loops)
+                    onFormThread(Me, Sub() Me.ToolStripProgressBar1.Value = t_loops)
                 End If
                 ' The current row is already written when the stop is seen. The partial file stays
                 ' in the temp folder and TempFiles is not set.
@@ -207,22 +201,21 @@ Partial Public Class importExcel
             sr.Close()
             sr.Dispose()
 
-            Me.ToolStripStatusLabel2.Text = t_loops
+            onFormThread(Me, Sub() Me.ToolStripStatusLabel2.Text = t_loops)
 
         Catch ex As Exception
             If sr IsNot Nothing Then sr.Dispose()
-            Me.ToolStripProgressBar1.Value = 0
-            Me.TextBoxMsg.Text = "【错误】写入临时文件时：" & ex.Message.ToString()
+            onFormThread(Me, Sub() Me.ToolStripProgressBar1.Value = 0)
+            onFormThread(Me, Sub() Me.TextBoxMsg.Text = "【错误】写入临时文件时：" & ex.Message.ToString())
             ReDim t_value(0, 0)
             Exit Sub
         End Try
         If b_stop Then
-            Me.TextBoxMsg.Text = "任务已被你中止"
+            onFormThread(Me, Sub() Me.TextBoxMsg.Text = "任务已被你中止")
             Exit Sub
         End If
 
-        Me.TextBoxMsg.Text = "OK, 请稍候..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() Me.TextBoxMsg.Text = "OK, 请稍候...")
 
         ' FormClosed opens the task-creation step only when TempFiles is set, which happens here
         ' after the whole sheet was written.
@@ -250,11 +243,11 @@ Partial Public Class importExcel
 
         If Me.RadioButton2.Checked Then
             If XCommons.isTest("\.xlsx$", Me.TextBoxFiles.Text, False) Then
-                Me.TextBoxMsg.Text = "xlsx 只能用 Microsoft.ACE.OLEDB.12.0 连接。"
+                onFormThread(Me, Sub() Me.TextBoxMsg.Text = "xlsx 只能用 Microsoft.ACE.OLEDB.12.0 连接。")
                 Return
             End If
             If Me.ComboBox1.SelectedIndex > 3 Then
-                Me.TextBoxMsg.Text = "Microsoft.Jet.OLEDB.4.0 只能选择：8.0、9.0、10.0、11.0 (xls格式)"
+                onFormThread(Me, Sub() Me.TextBoxMsg.Text = "Microsoft.Jet.OLEDB.4.0 只能选择：8.0、9.0、10.0、11.0 (xls格式)")
                 Return
             End If
         End If
@@ -278,7 +271,7 @@ Partial Public Class importExcel
             t_command.Connection = t_connect
         Catch ex As Exception
             t_connect.Dispose()
-            Me.TextBoxMsg.Text = "【错误】连接 Excel 文件时失败：" & vbCrLf & ex.Message.ToString() & t_s
+            onFormThread(Me, Sub() Me.TextBoxMsg.Text = "【错误】连接 Excel 文件时失败：" & vbCrLf & ex.Message.ToString() & t_s)
             Exit Sub
         End Try
 
@@ -302,7 +295,7 @@ Partial Public Class importExcel
                             ' 获取第一个名称
                             t_name = t_dt.Rows(i).Item("TABLE_NAME").ToString()
                             ' 显示表的名称
-                            Me.ComboBox2.Items.Insert(t_col, t_name)
+                            onFormThread(Me, Sub() Me.ComboBox2.Items.Insert(t_col, t_name))
                             t_col += 1
                         End If
                     Next
@@ -310,7 +303,7 @@ Partial Public Class importExcel
                 t_dt.Dispose()
                 ' Selecting index 0 raises SelectedIndexChanged, but b_i is already True while
                 ' this worker runs, so that handler returns instead of starting another load.
-                If t_col > 0 Then Me.ComboBox2.SelectedIndex = 0
+                If t_col > 0 Then onFormThread(Me, Sub() Me.ComboBox2.SelectedIndex = 0)
             End If
 
             t_line = Me.ComboBox2.Text
@@ -343,7 +336,7 @@ Partial Public Class importExcel
             End If
 
         Catch ex As Exception
-            Me.TextBoxMsg.Text = "获取 Excel 工作表名及前5条预览数据时出错：" & ex.Message.ToString
+            onFormThread(Me, Sub() Me.TextBoxMsg.Text = "获取 Excel 工作表名及前5条预览数据时出错：" & ex.Message.ToString)
 
         Finally
             t_connect.Close()
@@ -376,7 +369,7 @@ Partial Public Class importExcel
             t_name = "此工作表没有数据。"
             b_btn = False
         End If
-        Me.TextBoxMsg.Text = "工作表 = " & t_line & ", 总行数 = " & t_rows & vbCrLf & t_name
+        onFormThread(Me, Sub() Me.TextBoxMsg.Text = "工作表 = " & t_line & ", 总行数 = " & t_rows & vbCrLf & t_name)
 
     End Sub
 
@@ -421,8 +414,7 @@ Partial Public Class importExcel
     ''' </summary>
     Public Sub ThreadProcTask()
         ' 控件不可点击状态
-        buttonEnable()
-        Application.DoEvents()
+        onFormThread(Me, Sub() buttonEnable())
 
         ' 无论在什么线程中，电脑真正同时处理的任务始终只有一个
         Select Case x_id
@@ -432,10 +424,10 @@ Partial Public Class importExcel
             Case 20
                 saveTheExcels()
             Case Else
-                Me.TextBoxMsg.Text = "没有指定线程任务ID"
+                onFormThread(Me, Sub() Me.TextBoxMsg.Text = "没有指定线程任务ID")
         End Select
         ' 控件可点击状态
-        buttonEnable(True)
+        onFormThread(Me, Sub() buttonEnable(True))
         GC.Collect()
     End Sub
 

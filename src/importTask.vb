@@ -33,16 +33,18 @@ Public Class importTask
         b_stop = False
         b_next = False
         t_f = {"SID", "Citys", "Address", "Titles", "LAT", "LNG", "TEL", "FAX", "WWW"}
-        t_c(0) = getColsN(ComboBox1.Text)
-        t_c(1) = getColsN(ComboBox2.Text)
-        t_c(2) = getColsN(ComboBox3.Text)
-        t_c(3) = getColsN(ComboBox4.Text)
-        t_c(4) = getColsN(ComboBox5.Text)
-        t_c(5) = getColsN(ComboBox6.Text)
-        t_c(6) = getColsN(ComboBox8.Text)
-        t_c(7) = getColsN(ComboBox9.Text)
-        t_c(8) = getColsN(ComboBox10.Text)
-        myTasksTemp.SourceLatLng = getColsN(ComboBox7.Text)
+        onFormThread(Me, Sub()
+                             t_c(0) = getColsN(ComboBox1.Text)
+                             t_c(1) = getColsN(ComboBox2.Text)
+                             t_c(2) = getColsN(ComboBox3.Text)
+                             t_c(3) = getColsN(ComboBox4.Text)
+                             t_c(4) = getColsN(ComboBox5.Text)
+                             t_c(5) = getColsN(ComboBox6.Text)
+                             t_c(6) = getColsN(ComboBox8.Text)
+                             t_c(7) = getColsN(ComboBox9.Text)
+                             t_c(8) = getColsN(ComboBox10.Text)
+                             myTasksTemp.SourceLatLng = getColsN(ComboBox7.Text)
+                         End Sub)
 
         ' A negative type (none chosen) keeps LAT and LNG; type 0 also lands there through Case
         ' Else.
@@ -66,8 +68,7 @@ Public Class importTask
             End Select
         End If
         '统计
-        TextBoxMsg.Text = "统计数据行数中..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "统计数据行数中...")
         txtLine = ""
         txt_line = ""
         i = 0
@@ -86,18 +87,17 @@ Public Class importTask
             sr.Dispose()
         Catch ex As Exception
             sr.Dispose()
-            TextBoxMsg.Text = "统计数据时出错：" & vbCrLf & ex.Message.ToString
-            TextBoxMsg.ForeColor = Color.Red
+            onFormThread(Me, Sub() TextBoxMsg.Text = "统计数据时出错：" & vbCrLf & ex.Message.ToString)
+            onFormThread(Me, Sub() TextBoxMsg.ForeColor = Color.Red)
             Exit Sub
         End Try
-        ToolStripStatusLabel2.Text = 0
-        ToolStripStatusLabel3.Text = i
-        ToolStripProgressBar1.Maximum = i
-        ToolStripProgressBar1.Value = 0
+        onFormThread(Me, Sub() ToolStripStatusLabel2.Text = 0)
+        onFormThread(Me, Sub() ToolStripStatusLabel3.Text = i)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Maximum = i)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
 
         '数据导入缓存
-        TextBoxMsg.Text = "读取数据到缓存中..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() TextBoxMsg.Text = "读取数据到缓存中...")
         Dim sr2 As New StreamReader(myTasksTemp.TempFiles, System.Text.Encoding.Default)
         ' Sized for every physical line, blank ones included, so the kept rows (j) never exceed
         ' it. Rows past m stay unused.
@@ -139,29 +139,27 @@ Public Class importTask
                     End If
                 End If
                 If j Mod 1000 = 0 Then
-                    ToolStripStatusLabel2.Text = j
-                    ToolStripProgressBar1.Value = j
-                    System.Windows.Forms.Application.DoEvents()
+                    onFormThread(Me, Sub() ToolStripStatusLabel2.Text = j)
+                    onFormThread(Me, Sub() ToolStripProgressBar1.Value = j)
                 End If
                 txt_line = txtLine
             Loop
             sr2.Close()
             sr2.Dispose()
-            ToolStripStatusLabel2.Text = j
+            onFormThread(Me, Sub() ToolStripStatusLabel2.Text = j)
         Catch ex As Exception
             sr2.Dispose()
-            ToolStripProgressBar1.Value = 0
-            TextBoxMsg.Text = "读取数据到缓存时出错：" & ex.Message.ToString & " [" & j & "] " & txtLine & " 上一行:" & txt_line & vbCrLf & myTasksTemp.TempFiles
-            TextBoxMsg.ForeColor = Color.Red
+            onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
+            onFormThread(Me, Sub() TextBoxMsg.Text = "读取数据到缓存时出错：" & ex.Message.ToString & " [" & j & "] " & txtLine & " 上一行:" & txt_line & vbCrLf & myTasksTemp.TempFiles)
+            onFormThread(Me, Sub() TextBoxMsg.ForeColor = Color.Red)
             ReDim t_d(0, 0)
             Exit Sub
         End Try
         ' m is the last filled row; t_d may hold more rows than were kept.
         m = j - 1
-        ToolStripStatusLabel2.Text = 0
-        ToolStripProgressBar1.Value = 0
-        TextBoxMsg.Text = "连接任务文件中..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() ToolStripStatusLabel2.Text = 0)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
+        onFormThread(Me, Sub() TextBoxMsg.Text = "连接任务文件中...")
 
         Dim dbProvrderFactory As DbProviderFactory
         Dim dbConnection As DbConnection
@@ -178,8 +176,8 @@ Public Class importTask
         Catch ex As Exception
             dbCommand.Dispose()
             dbConnection.Dispose()
-            TextBoxMsg.Text = "连接任务文件时失败：" & myTasksTemp.files & vbCrLf & ex.Message.ToString
-            TextBoxMsg.ForeColor = Color.Red
+            onFormThread(Me, Sub() TextBoxMsg.Text = "连接任务文件时失败：" & myTasksTemp.files & vbCrLf & ex.Message.ToString)
+            onFormThread(Me, Sub() TextBoxMsg.ForeColor = Color.Red)
             ReDim t_d(0, 0)
             Exit Sub
         End Try
@@ -189,12 +187,11 @@ Public Class importTask
         ' k is reused here as the first data row. When any header name was recognised (b_sf), row
         ' 0 is the header and is skipped.
         If b_sf Then k = 1 Else k = 0
-        ToolStripStatusLabel3.Text = i - k
-        ToolStripStatusLabel2.Text = 0
-        ToolStripProgressBar1.Maximum = i
-        ToolStripProgressBar1.Value = 0
-        TextBoxMsg.Text = "数据写入任务文件中..."
-        Application.DoEvents()
+        onFormThread(Me, Sub() ToolStripStatusLabel3.Text = i - k)
+        onFormThread(Me, Sub() ToolStripStatusLabel2.Text = 0)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Maximum = i)
+        onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
+        onFormThread(Me, Sub() TextBoxMsg.Text = "数据写入任务文件中...")
         temp_i = Now
         j = 0
         i = i - 1
@@ -215,8 +212,7 @@ Public Class importTask
 
         Try
             '写入配置
-            TextBoxMsg.Text = "配置写入任务文件中..."
-            Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "配置写入任务文件中...")
             dbCommand.Parameters.Add(dbCommand.CreateParameter)
             ' Keys 10 to 16 hold the source settings and 20 holds GeoType. Keys 21, 22 and 100 get
             ' fixed starting values.
@@ -258,8 +254,7 @@ Public Class importTask
             dbCommand.ExecuteNonQuery()
 
             '写入数据
-            TextBoxMsg.Text = "数据写入任务文件中..."
-            Application.DoEvents()
+            onFormThread(Me, Sub() TextBoxMsg.Text = "数据写入任务文件中...")
             dbCommand.Parameters.Add(dbCommand.CreateParameter)
             ' The latitude and longitude column names follow the chosen coordinate type; e.g. type
             ' 2 writes to LATB and LNGB.
@@ -313,34 +308,33 @@ Public Class importTask
                 ' b_stop is checked only every 1000 rows, so a stop takes effect up to 999 rows
                 ' later. The whole transaction is then rolled back.
                 If j Mod 1000 = 0 Then
-                    ToolStripStatusLabel2.Text = j
-                    ToolStripProgressBar1.Value = j
-                    System.Windows.Forms.Application.DoEvents()
+                    onFormThread(Me, Sub() ToolStripStatusLabel2.Text = j)
+                    onFormThread(Me, Sub() ToolStripProgressBar1.Value = j)
                     If b_stop Then Exit For
                 End If
             Next
             If b_stop Then
                 '结果
                 dbTrans.Rollback()
-                TextBoxMsg.Text = "已停止导入。" & vbCrLf & "耗时 = " & DateDiff("s", temp_i, Now) & " 秒"
-                TextBoxMsg.ForeColor = Color.Red
+                onFormThread(Me, Sub() TextBoxMsg.Text = "已停止导入。" & vbCrLf & "耗时 = " & DateDiff("s", temp_i, Now) & " 秒")
+                onFormThread(Me, Sub() TextBoxMsg.ForeColor = Color.Red)
             Else
                 dbTrans.Commit()
-                TextBoxMsg.Text = "ok = " & j & vbCrLf & "耗时 = " & DateDiff("s", temp_i, Now) & " 秒"
-                TextBoxMsg.ForeColor = Color.Green
+                onFormThread(Me, Sub() TextBoxMsg.Text = "ok = " & j & vbCrLf & "耗时 = " & DateDiff("s", temp_i, Now) & " 秒")
+                onFormThread(Me, Sub() TextBoxMsg.ForeColor = Color.Green)
                 b_next = True
             End If
-            ToolStripStatusLabel2.Text = j
-            ToolStripProgressBar1.Value = 0
+            onFormThread(Me, Sub() ToolStripStatusLabel2.Text = j)
+            onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
         Catch ex As Exception
             dbTrans.Rollback()
-            TextBoxMsg.Text = "读写数据库时【出错】：" & ex.Message.ToString
-            TextBoxMsg.ForeColor = Color.Red
+            onFormThread(Me, Sub() TextBoxMsg.Text = "读写数据库时【出错】：" & ex.Message.ToString)
+            onFormThread(Me, Sub() TextBoxMsg.ForeColor = Color.Red)
         Finally
             dbCommand.Dispose()
             dbConnection.Close()
             dbConnection.Dispose()
-            ToolStripProgressBar1.Value = 0
+            onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
             ' Releases the buffered rows whether the import succeeded or not.
             ReDim t_d(0, 0)
         End Try
@@ -732,18 +726,17 @@ Public Class importTask
     End Sub
 
     Public Sub ThreadProcTask()
-        buttonEnable(0)
-        System.Windows.Forms.Application.DoEvents()
+        onFormThread(Me, Sub() buttonEnable(0))
         ' 10 runs the preview and column guessing; 20 runs the import.
         Select Case x_id
             Case 10
-                initTheForms()
+                onFormThread(Me, AddressOf initTheForms)
             Case 20
                 taskImportSQL()
             Case Else
-                TextBoxMsg.Text = "没有指定线程任务ID"
+                onFormThread(Me, Sub() TextBoxMsg.Text = "没有指定线程任务ID")
         End Select
-        buttonEnable(1)
+        onFormThread(Me, Sub() buttonEnable(1))
         GC.Collect()
     End Sub
 

@@ -24,7 +24,7 @@ Public Module TestFiles
     ''' </summary>
     Public Sub StartOnce()
         If b_started Then Return
-        Control.CheckForIllegalCrossThreadCalls = False
+        Control.CheckForIllegalCrossThreadCalls = True
         Directory.CreateDirectory(Path.Combine(Application.StartupPath, "xdb"))
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "xdb", "accdb"), Path.Combine(Application.StartupPath, "xdb", "accdb"), True)
         Using f As New FormStart
@@ -63,7 +63,7 @@ Public Module TestFiles
 
     ''' <summary>
     ''' Pumps until the form has started a worker thread (its field x_t) other than t_old, then
-    ''' waits for it without pumping, so no paint runs while it writes to the controls.
+    ''' until it ends, so the steps it hands to the form's thread run.
     ''' </summary>
     Public Sub WaitWorker(ByVal f As Object, Optional ByVal t_old As Thread = Nothing)
         Dim t As Thread = Nothing
@@ -71,7 +71,7 @@ Public Module TestFiles
                                 t = CType(Field(f, "x_t"), Thread)
                                 Return t IsNot Nothing AndAlso t IsNot t_old
                             End Function), "no worker thread started")
-        Assert.True(t.Join(60000), "worker thread still running")
+        Assert.True(WaitFor(Function() Not t.IsAlive, 60000), "worker thread still running")
         Application.DoEvents()
     End Sub
 
