@@ -283,26 +283,26 @@ Public Class FormConfig
                     tmp = dr("Values")
 
                     Select Case i
-                        Case SQL_LNG.SourceType
+                        Case cfgIDs.SourceType
                             myTasks.SourceType = tmp
-                        Case SQL_LNG.SourceFiles
+                        Case cfgIDs.SourceFiles
                             myTasks.SourceFiles = tmp
-                        Case SQL_LNG.SourceLatLng
+                        Case cfgIDs.SourceLatLng
                             myTasks.SourceLatLng = tmp
-                        Case SQL_LNG.TableName
+                        Case cfgIDs.TableName
                             myTasks.TableName = tmp
-                        Case SQL_LNG.sqlServer
+                        Case cfgIDs.sqlServer
                             myTasks.sqlServer = tmp
-                        Case SQL_LNG.sqlDatabase
+                        Case cfgIDs.sqlDatabase
                             myTasks.sqlDatabase = tmp
-                        Case SQL_LNG.sqlUID
+                        Case cfgIDs.sqlUID
                             myTasks.sqlUID = tmp
-                        Case SQL_LNG.GeoType
+                        Case cfgIDs.GeoType
                             ' GeoType is later used as an index into l_type for the title text.
                             If XCommons.isTest("^[0-9]{1}$", tmp, False) Then
                                 myTasks.GeoType = tmp
                             End If
-                        Case SQL_LNG.Map2
+                        Case cfgIDs.GeoMaps
                             If XCommons.isTest("^(0|1|2|3|4)$", tmp, False) Then
                                 ' i_map translates a stored map code into a combo index. The combo
                                 ' lists only maps whose API key is set. Example: with only the
@@ -311,7 +311,7 @@ Public Class FormConfig
                                 onFormThread(Me, Sub() ComboBoxMap.SelectedIndex = i_map(tmp))
                                 myTasks.GeoMaps = tmp
                             End If
-                        Case SQL_LNG.Lat_Lng
+                        Case cfgIDs.ExportLatLng
                             If XCommons.isTest("^[0-9\,]{1,10}", tmp, False) Then
                                 ' Wrapping the list in commas lets ",3," match only a whole code.
                                 ' Example: "1,3" becomes ",1,3,".
@@ -337,11 +337,11 @@ Public Class FormConfig
                                     onFormThread(Me, Sub() CheckBox4.Checked = True)
                                 End If
                             End If
-                        Case SQL_LNG.Configs
+                        Case cfgIDs.Configs
                             myTasks.Configs = tmp
-                        Case SQL_LNG.AddressInts
-                        Case SQL_LNG.AddressOutA
-                        Case SQL_LNG.AddressOutB
+                        Case cfgIDs.AddressInts
+                        Case cfgIDs.AddressOutA
+                        Case cfgIDs.AddressOutB
                     End Select
                     b_result_ok = True
                 End While

@@ -77,19 +77,19 @@ Public Class theMyPros
                     ik = rdr("ID")
                     kv = rdr("Values")
                     Select Case ik
-                        Case 10 : myTasks.SourceType = kv
-                        Case 11 : myTasks.SourceFiles = kv
-                        Case 12 : myTasks.SourceLatLng = kv
-                        Case 13 : myTasks.TableName = kv
-                        Case 14 : myTasks.sqlServer = kv
-                        Case 15 : myTasks.sqlDatabase = kv
-                        Case 16 : myTasks.sqlUID = kv
+                        Case cfgIDs.SourceType : myTasks.SourceType = kv
+                        Case cfgIDs.SourceFiles : myTasks.SourceFiles = kv
+                        Case cfgIDs.SourceLatLng : myTasks.SourceLatLng = kv
+                        Case cfgIDs.TableName : myTasks.TableName = kv
+                        Case cfgIDs.sqlServer : myTasks.sqlServer = kv
+                        Case cfgIDs.sqlDatabase : myTasks.sqlDatabase = kv
+                        Case cfgIDs.sqlUID : myTasks.sqlUID = kv
                         Case 17 '密码敏感
                         Case 18
                         Case 19
-                        Case 20 : If XCommons.isTest("^[0-9]{1}$", kv, False) Then myTasks.GeoType = kv
-                        Case 21 : If XCommons.isTest("^[0-9]{1}$", kv, False) Then myTasks.GeoMaps = kv
-                        Case 22
+                        Case cfgIDs.GeoType : If XCommons.isTest("^[0-9]{1}$", kv, False) Then myTasks.GeoType = kv
+                        Case cfgIDs.GeoMaps : If XCommons.isTest("^[0-9]{1}$", kv, False) Then myTasks.GeoMaps = kv
+                        Case cfgIDs.ExportLatLng
                             If XCommons.isTest("^[0-9\,]{1,10}", kv, False) Then
                                 kv = "," & kv & ","
                                 If kv.IndexOf(",0,") <> -1 Then myTasks.ExportLatLng(0) = 0
@@ -98,7 +98,7 @@ Public Class theMyPros
                                 If kv.IndexOf(",3,") <> -1 Then myTasks.ExportLatLng(3) = 3
                                 If kv.IndexOf(",4,") <> -1 Then myTasks.ExportLatLng(4) = 4
                             End If
-                        Case 100 : myTasks.Configs = kv
+                        Case cfgIDs.Configs : myTasks.Configs = kv
                     End Select
                 End While
             End If

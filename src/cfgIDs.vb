@@ -2,7 +2,7 @@
 ''' IDs of the rows in a task file's [cfg] table, as FormCreates.taskCreateFiles writes them and
 ''' theMyPros.readTasksConfig reads them.
 ''' </summary>
-Public Enum SQL_LNG
+Public Enum cfgIDs
     SourceType = 10
     SourceFiles = 11
     SourceLatLng = 12
@@ -11,8 +11,8 @@ Public Enum SQL_LNG
     sqlDatabase = 15
     sqlUID = 16
     GeoType = 20
-    Map2 = 21
-    Lat_Lng = 22
+    GeoMaps = 21
+    ExportLatLng = 22
     AddressInts = 30
     AddressOutA = 31
     AddressOutB = 32
