@@ -39,7 +39,7 @@ Public Class FormConfig
         Dim i_map As Integer
         Dim i_type(4) As Integer
         Dim s_type As String
-        Dim b_locked As Boolean = False
+        Dim b_saved As Boolean = False
         s_type = ""
 
         ' -1 means no map was chosen; the save stops before opening the database.
@@ -113,9 +113,9 @@ Public Class FormConfig
             cms.ExecuteNonQuery()
             cms.CommandText = "UPDATE [cfg] SET [Values] = '1' WHERE ID = 100"
             cms.ExecuteNonQuery()
-            ' b_locked turns True only after all three UPDATEs succeed. If any fails, myTasks is
+            ' b_saved turns True only after all three UPDATEs succeed. If any fails, myTasks is
             ' left unchanged, though earlier UPDATEs stay written.
-            b_locked = True
+            b_saved = True
             b_save = False
         Catch ex As Exception
             onFormThread(Me, Sub() TextBoxMsg.Text = "读写数据库时失败：" & myTasks.files & " 返回：" & ex.Message.ToString)
@@ -126,7 +126,7 @@ Public Class FormConfig
             cn.Dispose()
         End Try
 
-        If b_locked Then
+        If b_saved Then
             If myTasks.maps_load Then
                 myTasks.maps_load = False
             End If

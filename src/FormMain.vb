@@ -223,7 +223,7 @@ Public Class FormMain
             If Not myDatasLoad.regions Then
                 t_msg &= vbNewLine & "没有地区库文件，跳过地区标记。" & myDatasLoad.errMessages
             Else
-                initDataRegionsIndxe()
+                initDataRegionsIndex()
                 cms.CommandText = "select * from [tasks] where [B_RID] = 1 and [XID] >= 0 and [XID] <= 4 order by [ID]"
                 dr = cms.ExecuteReader
                 Dim l_rid As New List(Of Long())
@@ -233,7 +233,7 @@ Public Class FormMain
                     If i_s = 4 Then i_s = 0
                     Dim y As Decimal = dr(n_lat(i_s)), x As Decimal = dr(n_lng(i_s))
                     If y = 0 And x = 0 Then Continue While
-                    initDataRegionsIndxeXY(i_s)
+                    initDataRegionsIndexXY(i_s)
                     rdbCmd.Parameters.Clear()
                     rdbCmd.CommandText = "select [ID],[T_TS],[" & n_lat(i_s) & "],[" & n_lng(i_s) & "] from [Regions] where [" & n_lng(i_s) & "] between @x0 and @x1 and [" & n_lat(i_s) & "] between @y0 and @y1"
                     rdbCmd.Parameters.AddWithValue("@x0", x - 1)

@@ -53,8 +53,8 @@ Public Class FormTest
 
         Dim reader As SQLiteDataReader
 
-        Dim x_right, y_top, y_bottom As Decimal
-        Dim x_right_left As Decimal
+        Dim x_left, y_top, y_bottom As Decimal
+        Dim x_right As Decimal
         Dim M_ids() As Integer
         Dim M_indexs(12), I_POINT As Integer
         Dim ix_array(3) As String
@@ -131,7 +131,7 @@ Public Class FormTest
             If reader.HasRows = True Then
                 reader.Read()
                 ix_array(2) = CType(reader("ID"), String)
-                x_right = CType(reader(t_lng), Decimal)
+                x_left = CType(reader(t_lng), Decimal)
             Else
                 ix_array(2) = 0
             End If
@@ -142,7 +142,7 @@ Public Class FormTest
             If reader.HasRows = True Then
                 reader.Read()
                 ix_array(3) = CType(reader("ID"), String)
-                x_right_left = CType(reader(t_lng), Decimal)
+                x_right = CType(reader(t_lng), Decimal)
             Else
                 ix_array(3) = 0
             End If

@@ -251,13 +251,13 @@ Public Class XCommons
 
     End Function
 
-    Public Shared Function formDates(strDate As Date, Optional i_office As Double = 0.0) As String
-        If i_office = 0.0 Then
-            Return strDate.ToString("yyyy-MM-dd HH:mm:ss")
+    Public Shared Function formDates(t_date As Date, Optional i_offset As Double = 0.0) As String
+        If i_offset = 0.0 Then
+            Return t_date.ToString("yyyy-MM-dd HH:mm:ss")
         Else
             ' The offset is in hours and may be fractional or negative: 20:00 plus 8 gives 04:00
             ' the next day.
-            Return strDate.AddHours(i_office).ToString("yyyy-MM-dd HH:mm:ss")
+            Return t_date.AddHours(i_offset).ToString("yyyy-MM-dd HH:mm:ss")
         End If
 
     End Function

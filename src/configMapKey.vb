@@ -41,7 +41,7 @@ Public Class configMapKey
         End If
     End Sub
 
-    Public Sub ininTheForms()
+    Public Sub initTheForms()
         theMyPros.initMapsAPIKey()
         If theMyPros.myMapsAPIs.Enable Then
             TextBoxB.Text = theMyPros.myMapsAPIs.baidu
@@ -58,21 +58,21 @@ Public Class configMapKey
     End Sub
 
     Public Sub saveTheDatas()
-        Dim strA As String = "", strPathToConnect As String = "", strQ As String = ""
+        Dim strB As String = "", strA As String = "", strQ As String = ""
         onFormThread(Me, Sub()
-                             strA = TextBoxB.Text
-                             strPathToConnect = TextBoxA.Text
+                             strB = TextBoxB.Text
+                             strA = TextBoxA.Text
                              strQ = TextBoxQ.Text
                          End Sub)
         Dim HtmlText As String = ""
 
+        If strB <> "" Then strB = Trim(strB)
         If strA <> "" Then strA = Trim(strA)
-        If strPathToConnect <> "" Then strPathToConnect = Trim(strPathToConnect)
         If strQ <> "" Then strQ = Trim(strQ)
 
         ' Either 24 or 32 letters and digits. The same patterns are used in the TextChanged
         ' handlers and must stay in step.
-        If Not XCommons.isTest("^(([A-Za-z0-9]{24})|([A-Za-z0-9]{32}))$", strA, True) Then
+        If Not XCommons.isTest("^(([A-Za-z0-9]{24})|([A-Za-z0-9]{32}))$", strB, True) Then
             e_tab = 0
             e_msg = "这不是正确的百度地图AK格式"
             ' saveTheDatas runs on the worker thread, so the error is posted to the form's thread.
@@ -81,7 +81,7 @@ Public Class configMapKey
             Exit Sub
         End If
 
-        If Not XCommons.isTest("^[A-Za-z0-9]{32}$", strPathToConnect, True) Then
+        If Not XCommons.isTest("^[A-Za-z0-9]{32}$", strA, True) Then
             e_tab = 1
             e_msg = "这不是正确的高德地图key格式"
             Me.BeginInvoke(New InvokeDelegate(AddressOf showTheErrors))
@@ -96,8 +96,8 @@ Public Class configMapKey
             Exit Sub
         End If
 
-        If strA <> "" Then
-            HtmlText = XCommons.getHTTPPage("http://api.map.baidu.com/geoconv/v1/?coords=109.33471017,32.75794644&from=1&to=5&ak=" & strA, "UTF-8", "")
+        If strB <> "" Then
+            HtmlText = XCommons.getHTTPPage("http://api.map.baidu.com/geoconv/v1/?coords=109.33471017,32.75794644&from=1&to=5&ak=" & strB, "UTF-8", "")
             HtmlText = HtmlText.Replace("""", "")
             ' Quotes are stripped so that JSON "status":200, matches status:200,. A reply
             ' containing status:200, or 不存在 or 无效 counts as a rejected key.
@@ -109,8 +109,8 @@ Public Class configMapKey
             End If
         End If
 
-        If strPathToConnect <> "" Then
-            HtmlText = XCommons.getHTTPPage("http://restapi.amap.com/v3/geocode/regeo?location=109.33471017,32.75794644&s=rsv3&key=" & strPathToConnect, "UTF-8", "")
+        If strA <> "" Then
+            HtmlText = XCommons.getHTTPPage("http://restapi.amap.com/v3/geocode/regeo?location=109.33471017,32.75794644&s=rsv3&key=" & strA, "UTF-8", "")
             If HtmlText <> "" Then HtmlText = HtmlText.ToLower
             ' An empty reply fails here, though it does not fail for the other two services.
             If HtmlText = "" OrElse HtmlText.IndexOf("invalid_user_key") <> -1 OrElse HtmlText.IndexOf("userkey") <> -1 Then
@@ -139,12 +139,12 @@ Public Class configMapKey
         Try
             ' False overwrites the file. Each line has the form [name=key].
             Dim fs As New StreamWriter(theMyPros.myFilePaths.MapsApiKey, False, System.Text.Encoding.UTF8)
-            fs.WriteLine("[baidu=" & strA & "]")
-            fs.WriteLine("[amap=" & strPathToConnect & "]")
+            fs.WriteLine("[baidu=" & strB & "]")
+            fs.WriteLine("[amap=" & strA & "]")
             fs.WriteLine("[qq=" & strQ & "]")
             fs.Close()
             fs.Dispose()
-            theMyPros.myMapsAPIs.baidu = strA : theMyPros.myMapsAPIs.amap = strPathToConnect : theMyPros.myMapsAPIs.qq = strQ
+            theMyPros.myMapsAPIs.baidu = strB : theMyPros.myMapsAPIs.amap = strA : theMyPros.myMapsAPIs.qq = strQ
             ' Cleared before closeTheForms so closing does not ask about unsaved changes.
             b_save = False
             onFormThread(Me, Sub() LabelMsg.Text = "保存 OK")
@@ -238,7 +238,7 @@ Public Class configMapKey
     End Sub
 
     Private Sub configMapKey_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        LabelNotes.Text = "文件位置: " & theMyPros.myFilePaths.MapsApiKey : ininTheForms()
+        LabelNotes.Text = "文件位置: " & theMyPros.myFilePaths.MapsApiKey : initTheForms()
     End Sub
 
     Public Delegate Sub InvokeDelegate()

@@ -54,7 +54,7 @@ Public Class exportDatas
         Dim t_w As String
         Dim t_f As String
         Dim t_n As Integer, t_i As Integer, sql As String
-        Dim b_errrrr As Boolean = False, t_s As DateTime = Now()
+        Dim b_error As Boolean = False, t_s As DateTime = Now()
 
         Dim db_ole As OleDb.OleDbConnection
         Dim db_cmd As OleDb.OleDbCommand
@@ -213,7 +213,7 @@ Public Class exportDatas
             onFormThread(Me, Sub() ToolStripStatusLabel2.Text = i_count_sync2geo_row)
         Catch ex As Exception
             onFormThread(Me, Sub() TextBoxMsg.Text = "写入文件时出错：" + a_f & vbNewLine & ex.Message.ToString() & vbNewLine & db_cmd.CommandText)
-            b_errrrr = True
+            b_error = True
         Finally
             db_cmd.Dispose()
             db_ole.Close()
@@ -229,7 +229,7 @@ Public Class exportDatas
                 onFormThread(Me, Sub() TextBoxMsg.Text = "任务已停止。临时文件已删除。")
             End If
         Else
-            If b_errrrr = False Then
+            If b_error = False Then
                 onFormThread(Me, Sub() TextBoxMsg.Text = "导出成功 = " & a_f & vbNewLine & "保存行数 = " & i_count_sync2geo_row)
             End If
         End If
@@ -459,7 +459,7 @@ Public Class exportDatas
         Dim t_w As String
         Dim t_f As String
         Dim t_n As Integer, t_i As Integer
-        Dim b_errrrr As Boolean = False
+        Dim b_error As Boolean = False
 
         t_w = ""
         t_f = ""
@@ -570,7 +570,7 @@ Public Class exportDatas
             onFormThread(Me, Sub() ToolStripStatusLabel2.Text = i_count_sync2geo_row)
         Catch ex As Exception
             onFormThread(Me, Sub() TextBoxMsg.Text = "写入文件时出错：" + a_f & vbNewLine & ex.Message.ToString() & vbNewLine & db_cmd.CommandText)
-            b_errrrr = True
+            b_error = True
         Finally
             db_cmd.Dispose()
             db_ole.Close()
@@ -584,7 +584,7 @@ Public Class exportDatas
                 onFormThread(Me, Sub() TextBoxMsg.Text = "任务已停止。临时文件已删除。")
             End If
         Else
-            If b_errrrr = False Then
+            If b_error = False Then
                 onFormThread(Me, Sub() TextBoxMsg.Text = "导出成功 = " & a_f & vbNewLine & "保存行数 = " & i_count_sync2geo_row)
             End If
         End If

@@ -161,12 +161,12 @@ Public Class importTask
         onFormThread(Me, Sub() ToolStripProgressBar1.Value = 0)
         onFormThread(Me, Sub() TextBoxMsg.Text = "连接任务文件中...")
 
-        Dim dbProvrderFactory As DbProviderFactory
+        Dim dbProviderFactory As DbProviderFactory
         Dim dbConnection As DbConnection
         Dim dbCommand As SQLiteCommand
         Dim dbTrans As SQLiteTransaction
-        dbProvrderFactory = SQLiteFactory.Instance
-        dbConnection = dbProvrderFactory.CreateConnection
+        dbProviderFactory = SQLiteFactory.Instance
+        dbConnection = dbProviderFactory.CreateConnection
         dbCommand = New SQLiteCommand
         Try
             dbConnection.ConnectionString = "Data Source=" & myTasksTemp.files
@@ -810,7 +810,7 @@ Public Class importTask
         End If
     End Sub
 
-    Private Sub importSet_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub importTask_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         TextBoxMsg.Text = myTasksTemp.files
         If myTasksTemp.SourceType = "txt" Or myTasksTemp.SourceType = "kml" Then Label2.Text &= " (" & myTasksTemp.SourceFiles & ") 以下为临时缓存数据"
         If myTasksTemp.SourceType = "excel" Or myTasksTemp.SourceType = "access" Or myTasksTemp.SourceType = "sqlite" Then Label2.Text &= " ([" & myTasksTemp.TableName & "], " & myTasksTemp.SourceFiles & ") 以下为临时缓存数据"

@@ -163,7 +163,7 @@ Public Class theMyPros
     End Sub
 
     '加载数据-地区-创建索引
-    Public Shared Sub initDataRegionsIndxe()
+    Public Shared Sub initDataRegionsIndex()
         If myDatasLoad.regionsIndex = True Then Exit Sub
         Try
             rdbCmd.CommandText = "CREATE INDEX ixFID on Regions (FID);"
@@ -179,7 +179,7 @@ Public Class theMyPros
     End Sub
 
     '加载数据-地区-创建坐标索引
-    Public Shared Sub initDataRegionsIndxeXY(ByVal i_xy As Integer)
+    Public Shared Sub initDataRegionsIndexXY(ByVal i_xy As Integer)
         If i_xy > 3 Then Exit Sub
         If myDatasLoad.regionsIndexXY(i_xy) = True Then Exit Sub
         Dim a_ix() As String = {"ixOX", "ixOG", "ixOB", "ixOQ"}
@@ -276,7 +276,7 @@ Public Class theMyPros
     End Sub
 
     '坐标系转换-百度
-    Public Shared Function convertXYBaidu(ByVal i_form As Integer, ByVal t_lnglat As String) As String()
+    Public Shared Function convertXYBaidu(ByVal i_from As Integer, ByVal t_lnglat As String) As String()
         Dim i_x As String
         Dim a_lngs, a_lats As String
         a_lngs = ""
@@ -284,7 +284,7 @@ Public Class theMyPros
 
         '百度:1.GPS设备获取的角度坐标,wgs84坐标 2.GPS设备获取的米制坐标、sogou地图所用坐标 3.google地图、soso地图、aliyun地图、mapabc地图和amap地图所用坐标 4.3中列表地图坐标对应的米制坐标
         Dim i_maps As String
-        Select Case i_form
+        Select Case i_from
             Case 0 : i_maps = 1
             Case 1, 3 : i_maps = 3
             Case 2 : i_maps = 5
@@ -332,7 +332,7 @@ Public Class theMyPros
     End Function
 
     '坐标系转换-腾讯-http://lbs.qq.com/webservice_v1/guide-convert.html
-    Public Shared Function convertXYQQ(ByVal i_form As Integer, ByVal t_lnglat As String) As String()
+    Public Shared Function convertXYQQ(ByVal i_from As Integer, ByVal t_lnglat As String) As String()
         Dim i_x As String
         Dim a_lngs, a_lats As String
         a_lngs = ""
@@ -340,7 +340,7 @@ Public Class theMyPros
 
         '腾讯：传入坐标的类型。1 GPS坐标 2 sogou经纬度 3 baidu经纬度 4 mapbar经纬度 5 默认值，腾讯地图、google地图、高德地图所用坐标
         Dim i_maps As String
-        Select Case i_form
+        Select Case i_from
             Case 0 : i_maps = 1
             Case 1 : i_maps = 5
             Case 2 : i_maps = 3
@@ -389,7 +389,7 @@ Public Class theMyPros
     End Function
 
     '坐标系转换-埃创软件:种地理信息系统与GPS之间的偏移判断与恢复方法
-    Public Shared Function convertOffsetMapBar(ByVal i_form As Integer, ByVal t_lnglat As String) As String()
+    Public Shared Function convertOffsetMapBar(ByVal i_from As Integer, ByVal t_lnglat As String) As String()
         Dim a_lngs, a_lats, t_x As String
         Dim a_xy() As String
         Dim ia_xy(1) As Decimal
@@ -400,7 +400,7 @@ Public Class theMyPros
             t_x = System.Text.RegularExpressions.Regex.Replace(t_x, "\;+$", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
             t_x = System.Text.RegularExpressions.Regex.Replace(t_x, "^\;+", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
             a_xy = t_x.Split(";")
-            If i_form = 0 Then
+            If i_from = 0 Then
                 '接GPS坐标
                 For i As Integer = 0 To UBound(a_xy)
                     Dim a_xyx() As String = a_xy(i).Split(",")
@@ -446,19 +446,19 @@ Public Class theMyPros
     End Function
 
     '在线坐标转换
-    Public Shared Function convertXYGPSspg(ByVal i_form As Integer, ByVal t_latlng As String, ByVal i_to As Integer) As String()
+    Public Shared Function convertXYGPSspg(ByVal i_from As Integer, ByVal t_latlng As String, ByVal i_to As Integer) As String()
         Dim i_x As String
         Dim a_lngs, a_lats As String
         a_lngs = ""
         a_lats = ""
         Try
             t_latlng = System.Text.RegularExpressions.Regex.Replace(t_latlng, "\;+$", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
-            i_x = XCommons.getHTTPPage("http://app.geoservice.example/__app/convert/?key=" & myUserInfo.uid & "X" & myUserInfo.key & "&pid=1&from=" & i_form & "&to=" & i_to & "&point=" & t_latlng, "UTF-8", "")
+            i_x = XCommons.getHTTPPage("http://app.geoservice.example/__app/convert/?key=" & myUserInfo.uid & "X" & myUserInfo.key & "&pid=1&from=" & i_from & "&to=" & i_to & "&point=" & t_latlng, "UTF-8", "")
             i_x = i_x.Replace(Chr(34), "")
             i_x = i_x.Replace(Chr(10), "")
             i_x = i_x.Replace(Chr(13), "")
             i_x = i_x.Replace(Chr(9), "")
-            XCommons.saveTextFile(Application.StartupPath & "\convert_test.txt", "http://app.geoservice.example/__app/convert/?key=" & myUserInfo.uid & "X***" & "&pid=1&from=" & i_form & "&to=" & i_to & "&point=" & t_latlng & vbNewLine & i_x)
+            XCommons.saveTextFile(Application.StartupPath & "\convert_test.txt", "http://app.geoservice.example/__app/convert/?key=" & myUserInfo.uid & "X***" & "&pid=1&from=" & i_from & "&to=" & i_to & "&point=" & t_latlng & vbNewLine & i_x)
             If XCommons.isTest("\<status\>200\<\/status\>", i_x, False) Then
                 i_x = System.Text.RegularExpressions.Regex.Match(i_x, "\<result\>(.[^\<\>]*)\<\/result\>").Groups(1).Value
                 If Not (i_x = "") Then
